@@ -1,0 +1,30 @@
+Public Class CreateProcess
+    Private Class PROCESS_INFORMATION
+        Public hProcess As IntPtr
+        Public hThread As IntPtr
+        Public ProcessId As Integer
+        Public ThreadId As Integer
+    End Class
+
+    Private Declare Function NativeCreateProcess Lib "CoreDll.dll" Alias "CreateProcess" (ByVal imageName As String, _
+     ByVal cmdLine As String, _
+     ByVal lpProcessAttributes As IntPtr, _
+     ByVal lpThreadAttributes As IntPtr, _
+     ByVal boolInheritHandles As Integer, _
+     ByVal dwCreationFlags As Integer, _
+     ByVal lpEnvironment As IntPtr, _
+     ByVal lpszCurrentDir As IntPtr, _
+     ByVal si() As Byte, _
+     ByVal pi As PROCESS_INFORMATION) As Integer
+
+    ''' <summary>
+    ''' Starts ExeName with CmdLine and returns at once, without waiting for the new process to run
+    ''' or end.
+    ''' </summary>
+    Public Shared Sub [Call](ByVal ExeName As String, ByVal CmdLine As String)
+        Dim pi As New PROCESS_INFORMATION
+        ' si is a zero-filled 129-byte buffer passed in the startup-info position.
+        Dim si(128) As Byte
+        NativeCreateProcess(ExeName, CmdLine, IntPtr.Zero, IntPtr.Zero, 0, 0, IntPtr.Zero, IntPtr.Zero, si, pi)
+    End Sub
+End Class
