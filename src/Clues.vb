@@ -78,7 +78,7 @@ Public Class Clues
     ''' <summary>
     ''' Returns the internal array itself, so changes made through it affect this list.
     ''' </summary>
-    Friend Function AccessClues() As Clue()
+    Friend Function GetAllClues() As Clue()
         Return Me.needViewClues
     End Function
 

@@ -152,7 +152,7 @@ Public NotInheritable Class CluesListView
 
             ' State is read from m_Clues on every draw, so strike-through follows solving without
             ' rebuilding itemArray.
-            If Me.m_Clues(clueItem.ClueIndex).State = ClueState.Completed Then
+            If Me.m_Clues(clueItem.ClueIndex).ClueState = ClueState.Completed Then
                 Me.screenBufferGraphics.DrawString(clueItem.Text, Me.FontFinishedClue, textBrush, Me.TextLeftPosition, nRow)
             Else
                 Me.screenBufferGraphics.DrawString(clueItem.Text, Me.FontUnfinishedClue, textBrush, Me.TextLeftPosition, nRow)

@@ -111,12 +111,12 @@ Public NotInheritable Class FormatPUZ
             ' on.
             Dim tmpArray(lstAcross.Count - 1) As Clue
             Array.Copy(lstAcross.ToArray, 0, tmpArray, 0, lstAcross.Count)
-            ClueAcross = New Clues(tmpArray)
+            CluesAcross = New Clues(tmpArray)
 
             tmpArray = Nothing
             ReDim tmpArray(lstDown.Count - 1)
             Array.Copy(lstDown.ToArray, 0, tmpArray, 0, lstDown.Count)
-            ClueDown = New Clues(tmpArray)
+            CluesDown = New Clues(tmpArray)
 
             'Notes 
             If mData(pDataClues) <> 0 Then

@@ -185,7 +185,7 @@ Public Class FormatTXT
 
                                     ElseIf puzzlegrid.Chars(i) = LEGACYSPACE Then
                                         Cells(i) = New Puzzle.Cell
-                                        Cells(i).Type = CellType.Empty
+                                        Cells(i).CellType = CellType.Empty
 
                                     Else
                                         ' Any other character, such as a digit or punctuation,
@@ -203,7 +203,7 @@ Public Class FormatTXT
                             Next
 
                             For i As Integer = 0 To Cells.Length - 1
-                                If Cells(i).Type = CellType.Blank Then
+                                If Cells(i).CellType = CellType.Blank Then
                                     ' Only the first playable cell decides HasAnswers.
                                     HasAnswers = (Cells(i).Answer <> " "c)
                                     Exit For

@@ -128,13 +128,13 @@ Public Class FormatXPFStandard
                                     ' check/reveal information
                                     Select Case line.Chars(posIndex + 2)
                                         Case "1"c
-                                            Cells(i).State = CellState.Wrong
+                                            Cells(i).CellState = CellState.Wrong
                                             CellsCheckedTotal += 1
                                         Case "2"c
-                                            Cells(i).State = CellState.Checked
+                                            Cells(i).CellState = CellState.Checked
                                             CellsCheckedTotal += 1
                                         Case "3"c
-                                            Cells(i).State = CellState.Revealed
+                                            Cells(i).CellState = CellState.Revealed
                                             CellsRevealedTotal += 1
                                     End Select
 
@@ -214,7 +214,7 @@ Public Class FormatXPFStandard
                             Loop While i <> line.Length \ 3
 
                             For i = 0 To Cells.Length - 1
-                                If Cells(i).Type = CellType.Blank Then
+                                If Cells(i).CellType = CellType.Blank Then
                                     ' Only the first playable cell decides whether the file holds
                                     ' answers. A space there means it has none.
                                     HasAnswers = (Cells(i).Answer <> " "c)
@@ -243,7 +243,7 @@ Public Class FormatXPFStandard
 
                                         End Select
                                         clueObj = New Clue(CInt(acrossClues.Item(iscurClue)), xmlread.ReadString)
-                                        clueObj.State = curClueState
+                                        clueObj.ClueState = curClueState
 
                                         clueArray.Add(clueObj)
                                         iscurClue += 1
@@ -278,7 +278,7 @@ Public Class FormatXPFStandard
                                         ' Down clue numbers come in grid order from downClues, the
                                         ' same way as the across clues.
                                         clueObj = New Clue(CInt(downClues.Item(iscurClue)), xmlread.ReadString)
-                                        clueObj.State = curClueState
+                                        clueObj.ClueState = curClueState
                                         downClueArray.Add(clueObj)
                                         iscurClue += 1
                                     End If

@@ -8,7 +8,7 @@ Module MCW
     ''' </summary>
     Public Class [Const]
         Public Shared ReadOnly APP_NAME As String = Assembly.GetExecutingAssembly.GetName().Name
-        Public Shared ReadOnly STARTUP_PATH As String = Path.GetDirectoryName(Assembly.GetExecutingAssembly.GetName().CodeBase)
+        Public Shared ReadOnly STARTUP_PATH As String = Path.GetDirectoryName(New Uri(Assembly.GetExecutingAssembly.GetName().CodeBase).LocalPath)
         Public Shared ReadOnly HELP_FILE As String = "\Windows\" & APP_NAME & ".htm"
         ''' <summary>
         ''' The .reg file sits beside the program, in the folder of the assembly's CodeBase.
@@ -79,7 +79,7 @@ Module MCW
             End Get
         End Property
 
-        Friend Property State() As ClueState
+        Friend Property ClueState() As ClueState
             Get
                 Return _state
             End Get
@@ -123,7 +123,7 @@ Module MCW
         End If
     End Sub
 
-    Public RC4Crypto As New RC4Cryptography
+    Public RC4Crypto As New OwnerKeyCipher
 
     ''' <summary>
     ''' The native call writes the path into the 255-char buffer. The text before the first null
@@ -140,7 +140,7 @@ Module MCW
     End Function
 
 #Region "Win API Functions"
-    <DllImport("coredll.dll")> _
+    <DllImport("coredll.dll", CharSet:=CharSet.Unicode)> _
     Private Function SHGetSpecialFolderPath(ByVal hwndOwner As Integer, ByVal lpszPath As String, ByVal nFolder As SpecialDirectories, ByVal fCreate As Boolean) As Boolean
     End Function
 

@@ -45,4 +45,8 @@ Class OwnerKeyCipher
         Next
         Return str2
     End Function
+
+    Function Encrypt(ByVal data As Byte()) As Byte()
+        Return Decrypt(data)
+    End Function
 End Class

@@ -1525,6 +1525,7 @@ Public MustInherit Class Puzzle
         If tx <= offsetCellX + 1 OrElse tx >= offsetCellX + horizontal_cells_displayed - 2 Then
             newValue = tx - horizontal_cells_displayed \ 2
             If newValue >= gridW - horizontal_cells_displayed Then newValue = gridW - horizontal_cells_displayed + 1
+            If newValue < 0 Then newValue = 0
 
             hsb.Value = newValue
         End If
@@ -1533,6 +1534,7 @@ Public MustInherit Class Puzzle
         If ty <= offsetCellY + 1 OrElse ty >= offsetCellY + vertical_cells_displayed - 2 Then
             newValue = ty - vertical_cells_displayed \ 2
             If newValue >= gridH - vertical_cells_displayed Then newValue = gridH - vertical_cells_displayed + 1
+            If newValue < 0 Then newValue = 0
 
             vsb.Value = newValue
         End If
@@ -1843,7 +1845,7 @@ Public MustInherit Class Puzzle
     End Sub
 
     ''' <summary>
-    ''' Moves to the clue GetNextClue returns in the current direction. It selects the first cell,
+    ''' Moves to the clue NextClueNo returns in the current direction. It selects the first cell,
     ''' or the first free cell after it when SkipToNextBlank is on and the first cell is filled.
     ''' </summary>
     Private Sub OemCloseBracketsKeyDown()
@@ -1854,9 +1856,9 @@ Public MustInherit Class Puzzle
         Dim clueIndex As Int32
 
         If Me.HighlightAcross = True Then
-            clueIndex = Me._cluesAcross.GetNextClue(Me.HighlightClueNo)
+            clueIndex = Me._cluesAcross.NextClueNo(Me.HighlightClueNo)
         Else
-            clueIndex = Me._cluesDown.GetNextClue(Me.HighlightClueNo)
+            clueIndex = Me._cluesDown.NextClueNo(Me.HighlightClueNo)
         End If
 
         Me.HighlightClueNo = clueIndex
@@ -1893,9 +1895,9 @@ Public MustInherit Class Puzzle
         Dim clueIndex As Int32
 
         If Me.HighlightAcross = True Then
-            clueIndex = Me._cluesAcross.GetPreviousClue(Me.HighlightClueNo)
+            clueIndex = Me._cluesAcross.PreviousClueNo(Me.HighlightClueNo)
         Else
-            clueIndex = Me._cluesDown.GetPreviousClue(Me.HighlightClueNo)
+            clueIndex = Me._cluesDown.PreviousClueNo(Me.HighlightClueNo)
         End If
 
         Me.HighlightClueNo = clueIndex

@@ -1,4 +1,4 @@
-Partial Class Register
+Partial Class frmRegister
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Security.Cryptography
 
-Public Class Register
+Public Class frmRegister
 
     Private mFile As String
 
@@ -36,8 +36,8 @@ Public Class Register
     End Sub
 
     Private Sub btnRegister_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRegister.Click
-        Dim _regkey As New RegCode
-        If _regkey.Check(Me.tbxRegCode.Text) Then
+        Dim _regkey As New Cryptography
+        If _regkey.isSerialValid(Me.tbxRegCode.Text) Then
             Dim regFile As New FileStream([Const].REG_FILE, FileMode.Create)
             Dim writer As New BinaryWriter(regFile)
             Dim content(99) As Byte

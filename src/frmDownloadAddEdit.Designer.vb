@@ -12,6 +12,7 @@ Partial Class frmDownloadAddEdit
     Friend WithEvents lblTitle As System.Windows.Forms.Label
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents btnAddOK As System.Windows.Forms.Button
+    Friend WithEvents btnDelete As System.Windows.Forms.Button
     Friend WithEvents tbxName As System.Windows.Forms.TextBox
     Friend WithEvents tbxURL As System.Windows.Forms.TextBox
     Friend WithEvents Label3 As System.Windows.Forms.Label
@@ -28,6 +29,7 @@ Partial Class frmDownloadAddEdit
         Me.lblTitle = New System.Windows.Forms.Label
         Me.btnCancel = New System.Windows.Forms.Button
         Me.btnAddOK = New System.Windows.Forms.Button
+        Me.btnDelete = New System.Windows.Forms.Button
         Me.tbxName = New System.Windows.Forms.TextBox
         Me.tbxURL = New System.Windows.Forms.TextBox
         Me.Label3 = New System.Windows.Forms.Label
@@ -58,6 +60,7 @@ Partial Class frmDownloadAddEdit
         '
         Me.btnAddOK.Location = New System.Drawing.Point(80, 164)
         Me.btnAddOK.Text = "OK"
+        Me.btnAddOK.Enabled = False
         '
         'tbxName
         '

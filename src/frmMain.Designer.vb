@@ -15,6 +15,7 @@ Partial Public Class frmMain
     Private WithEvents dltPuzzles As InTheHand.Windows.Forms.DocumentList
     Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuToolsReceiveViaInfrared As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuToolsGetViaEmail As System.Windows.Forms.MenuItem
     Friend WithEvents inpMain As Microsoft.WindowsCE.Forms.InputPanel
     Friend WithEvents mnuToolsOptions As System.Windows.Forms.MenuItem
     Friend WithEvents mnuToolsHelp As System.Windows.Forms.MenuItem
@@ -25,6 +26,7 @@ Partial Public Class frmMain
         Me.mnuTools = New System.Windows.Forms.MenuItem
         Me.mnuToolsOptions = New System.Windows.Forms.MenuItem
         Me.mnuToolsReceiveViaInfrared = New System.Windows.Forms.MenuItem
+        Me.mnuToolsGetViaEmail = New System.Windows.Forms.MenuItem
         Me.MenuItem3 = New System.Windows.Forms.MenuItem
         Me.mnuToolsAbout = New System.Windows.Forms.MenuItem
         Me.mnuToolsHelp = New System.Windows.Forms.MenuItem
@@ -32,6 +34,7 @@ Partial Public Class frmMain
         Me.inpMain = New Microsoft.WindowsCE.Forms.InputPanel
         Me.mnuMain.MenuItems.Add(Me.mnuTools)
         Me.mnuTools.MenuItems.Add(Me.mnuToolsOptions)
+        Me.mnuTools.MenuItems.Add(Me.mnuToolsGetViaEmail)
         Me.mnuTools.MenuItems.Add(Me.mnuToolsReceiveViaInfrared)
         Me.mnuTools.MenuItems.Add(Me.MenuItem3)
         Me.mnuTools.MenuItems.Add(Me.mnuToolsAbout)
@@ -44,6 +47,10 @@ Partial Public Class frmMain
         'mnuToolsOptions
         '
         Me.mnuToolsOptions.Text = "Options…"
+        '
+        'mnuToolsGetViaEmail
+        '
+        Me.mnuToolsGetViaEmail.Text = "Download Puzzles…"
         '
         'mnuToolsReceiveViaInfrared
         '

@@ -34,11 +34,11 @@ Public Class frmMain
         dlgOptions = New frmOptions
         ' FilterIndex counts from 1 and the combo counts from 0. For example, FilterIndex 2
         ' selects combo item 1.
-        dlgOptions.cboFilterIndex.SelectedIndex = dltPuzzles.FilterIndex - 1
+        dlgOptions.cbxDisplay.SelectedIndex = dltPuzzles.FilterIndex - 1
 
         Me.Text = ""
         dlgOptions.ShowDialog()
-        dltPuzzles.FilterIndex = dlgOptions.cboFilterIndex.SelectedIndex + 1
+        dltPuzzles.FilterIndex = dlgOptions.cbxDisplay.SelectedIndex + 1
 
         dlgOptions.Dispose()
 
@@ -47,7 +47,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub mnuToolsGetViaEmail_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuToolsGetViaEmail_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuToolsGetViaEmail.Click
         Dim dlg As frmDownload
         dlg = New frmDownload
         dlg.Text = Me.Text
@@ -135,9 +135,9 @@ Public Class frmMain
                 Dim data(99) As Byte
                 iFile.Read(data, 0, Convert.ToInt32(iFile.Length))
                 data = RC4Crypto.Decrypt(data)
-                Dim cr As CodeRunner
-                cr = New CodeRunner
-                If cr.Decrypt(System.Text.Encoding.ASCII.GetString(data, 80, 20)) Then
+                Dim cr As Cryptography
+                cr = New Cryptography
+                If cr.isSerialValid(System.Text.Encoding.ASCII.GetString(data, 80, 20)) Then
                     BFR = 888
                 End If
             End If
@@ -195,7 +195,7 @@ Public Class frmMain
             If rc = DialogResult.Yes Then
                 For Each fi As FileInfo In files
                     If File.Exists([Const].DOCUMENT_FOLDER & "\" & fi.Name) _
-                        AndAlso dlgNewPuzzle.chkSecureEraseReplace.Checked Then
+                        AndAlso dlgNewPuzzle.cbxDoNotOverWrite.Checked Then
                     Else
                         File.Copy(fi.FullName, [Const].DOCUMENT_FOLDER & "\" & fi.Name, True)
                     End If
@@ -242,13 +242,13 @@ Public Class frmMain
 
     Public Sub Beam(ByVal filename As String, ByVal caller As Form)
         Me.Text = caller.Text
-        dltPuzzles.Beam(dltPuzzles.FileName)
+        dltPuzzles.Beam(filename)
         Me.Text = ""
         caller.Focus()
     End Sub
 
     Public Sub SendEmail(ByVal filename As String)
-        dltPuzzles.SendEmail(dltPuzzles.FileName)
+        dltPuzzles.SendEmail(filename)
     End Sub
 
     Private Sub frmPuzzle_ShortCutClose() Handles m_puzzleDialog.ShortCutClose

@@ -11,16 +11,16 @@ Public Class frmOptions
     End Sub
 
     Private Sub frmOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        cbxDeleteAfterConversion.Checked = frmMain.GameOptions.DeleteAfterConversion
+        cbxDeleteAfterConversion.Checked = GameOptions.DeleteAfterConversion
         ' The stored value is used directly as an index into the three list entries (0 to 2), so
         ' adding or reordering items changes what saved settings mean.
-        cbxDisplay.SelectedIndex = frmMain.GameOptions.DisplayInListView
+        cbxDisplay.SelectedIndex = GameOptions.DisplayInListView
     End Sub
 
     Protected Overrides Sub OnClosing(ByVal e As CancelEventArgs)
-        ' Settings are written back to frmMain.GameOptions when the form closes.
-        frmMain.GameOptions.DeleteAfterConversion = cbxDeleteAfterConversion.Checked
-        frmMain.GameOptions.DisplayInListView = cbxDisplay.SelectedIndex
+        ' Settings are written back to GameOptions when the form closes.
+        GameOptions.DeleteAfterConversion = cbxDeleteAfterConversion.Checked
+        GameOptions.DisplayInListView = cbxDisplay.SelectedIndex
     End Sub
 
     Private Sub frmOptions_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize

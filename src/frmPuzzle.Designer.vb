@@ -41,6 +41,7 @@ Partial Class frmPuzzle
     Friend WithEvents mnuPuzzleCheckCurrentLetter As System.Windows.Forms.MenuItem
     Friend WithEvents mnuToolsSendviaEmail As System.Windows.Forms.MenuItem
     Friend WithEvents mnuToolsBeamCrossword As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuToolsDownloads As System.Windows.Forms.MenuItem
     Friend WithEvents mnuToolsAbout As System.Windows.Forms.MenuItem
     Friend WithEvents mnuToolsHelp As System.Windows.Forms.MenuItem
     Friend WithEvents mnuPuzzleCheckAllLetters As System.Windows.Forms.MenuItem
@@ -116,6 +117,7 @@ Partial Class frmPuzzle
         Me.MenuItem9 = New System.Windows.Forms.MenuItem
         Me.mnuToolsSendviaEmail = New System.Windows.Forms.MenuItem
         Me.mnuToolsBeamCrossword = New System.Windows.Forms.MenuItem
+        Me.mnuToolsDownloads = New System.Windows.Forms.MenuItem
         Me.MenuItem13 = New System.Windows.Forms.MenuItem
         Me.mnuToolsSavePuzzleAs = New System.Windows.Forms.MenuItem
         Me.mnuToolsDeletePuzzle = New System.Windows.Forms.MenuItem
@@ -301,6 +303,7 @@ Partial Class frmPuzzle
         Me.mnuTools.MenuItems.Add(Me.MenuItem9)
         Me.mnuTools.MenuItems.Add(Me.mnuToolsSendviaEmail)
         Me.mnuTools.MenuItems.Add(Me.mnuToolsBeamCrossword)
+        Me.mnuTools.MenuItems.Add(Me.mnuToolsDownloads)
         Me.mnuTools.MenuItems.Add(Me.MenuItem13)
         Me.mnuTools.MenuItems.Add(Me.mnuToolsSavePuzzleAs)
         Me.mnuTools.MenuItems.Add(Me.mnuToolsDeletePuzzle)
@@ -328,6 +331,10 @@ Partial Class frmPuzzle
         'mnuToolsBeamCrossword
         '
         Me.mnuToolsBeamCrossword.Text = "Beam Crossword…"
+        '
+        'mnuToolsDownloads
+        '
+        Me.mnuToolsDownloads.Text = "Download Puzzles…"
         '
         'MenuItem13
         '

@@ -78,7 +78,7 @@ Public Class frmPuzzle
     ''' caption the dialog ends with is taken back. The caption must be restored before Activate,
     ''' which is given Me.Text.
     ''' </summary>
-    Private Sub mnuToolsDownloads_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuToolsDownloads_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuToolsDownloads.Click
         Dim downloadDialog As New frmDownload
 
         downloadDialog.Text = Me.Text
@@ -334,7 +334,7 @@ Public Class frmPuzzle
         ' OnClosing and Dispose.
         If Me.notepadForm Is Nothing Then
             Me.notepadForm = New frmNotepad
-            Me.notepadForm.txtMain.Text = Me.m_puzzle.Notes
+            Me.notepadForm.tbxNotepad.Text = Me.m_puzzle.Notes
         End If
         Me.notepadForm.Text = Me.Text
         Me.Text = ""
@@ -342,7 +342,7 @@ Public Class frmPuzzle
         Me.notepadForm.ShowDialog()
 
         Me.Text = Me.notepadForm.Text
-        Me.m_puzzle.Notes = Me.notepadForm.txtMain.Text
+        Me.m_puzzle.Notes = Me.notepadForm.tbxNotepad.Text
 
         If Not Me.Focus Then
             _mcInstance.Activate(Me.Text)
@@ -447,7 +447,7 @@ Public Class frmPuzzle
     Private saveDialog As SaveFileDialog
     Private clueBox As ClueBox
     Private positionLabel As System.Windows.Forms.TextBox
-    Private downloadHandler As OnlineDownload
+    Private downloadHandler As frmMain
     Private notepadForm As frmNotepad
     Private notepadSize As Integer
     Private imgList As ImageList
@@ -455,7 +455,7 @@ Public Class frmPuzzle
     ''' <summary>
     ''' LastPuzzle is cleared while this form is open and is set again in Puzzle_Close.
     ''' </summary>
-    Public Sub New(ByVal parent As OnlineDownload)
+    Public Sub New(ByVal parent As frmMain)
         Me.New()
         Me.downloadHandler = parent
         _mcInstance.GameOptions.LastPuzzle = ""
@@ -578,7 +578,7 @@ Public Class frmPuzzle
 
             ' The first across clue is shown initially, so the puzzle must have at least one
             ' across clue for index 0 to exist.
-            firstClue = Me.m_puzzle.AcrossClues.GetClue(Me.m_puzzle.AcrossClues.GetClues()(0).ClueNo)
+            firstClue = Me.m_puzzle.CluesAcross.GetClue(Me.m_puzzle.CluesAcross.GetAllClues()(0).ClueNo)
 
             With Me.m_puzzle
                 .Parent = Me
@@ -676,7 +676,7 @@ Public Class frmPuzzle
         Me.m_puzzle.HighLightClueCells(Me.m_across.ClueNo, True)
 
         Dim selectedClue As _mcInstance.Clue
-        selectedClue = Me.m_puzzle.AcrossClues.GetClue(Me.m_across.ClueNo)
+        selectedClue = Me.m_puzzle.CluesAcross.GetClue(Me.m_across.ClueNo)
         Me.clueBox.Display("A" & selectedClue.ClueNo & ". ", selectedClue.Text)
 
         Me.tbbCrossword.Pushed = True
@@ -701,7 +701,7 @@ Public Class frmPuzzle
         Me.m_puzzle.HighLightClueCells(Me.m_down.ClueNo, False)
 
         Dim selectedClue As _mcInstance.Clue
-        selectedClue = Me.m_puzzle.DownClues.GetClue(Me.m_down.ClueNo)
+        selectedClue = Me.m_puzzle.CluesDown.GetClue(Me.m_down.ClueNo)
         Me.clueBox.Display("D" & selectedClue.ClueNo & ". ", selectedClue.Text)
 
         Me.tbbCrossword.Pushed = True
@@ -797,7 +797,7 @@ Public Class frmPuzzle
                 If Me.m_across Is Nothing Then
                     ' Lists are created on first use and kept hidden until positioned and
                     ' parented. Later toggles reuse the same instance.
-                    Me.m_across = New CluesListView(Me.m_puzzle.AcrossClues.GetClues(), Nothing)
+                    Me.m_across = New CluesListView(Me.m_puzzle.CluesAcross.GetAllClues(), Nothing)
                     Me.m_across.Bounds = New Rectangle(0, 0, Me.Width, Me.Height)
                     Me.m_across.Visible = False
                     Me.m_across.Parent = Me
@@ -846,7 +846,7 @@ Public Class frmPuzzle
                 ' If the down list doesn't exist,
                 ' create it
                 If Me.m_down Is Nothing Then
-                    Me.m_down = New CluesListView(Me.m_puzzle.DownClues.GetClues(), Nothing)
+                    Me.m_down = New CluesListView(Me.m_puzzle.CluesDown.GetAllClues(), Nothing)
                     Me.m_down.Bounds = New Rectangle(0, 0, Me.Width, Me.Height)
                     Me.m_down.Visible = False
                     Me.m_down.Parent = Me
@@ -868,6 +868,7 @@ Public Class frmPuzzle
 
                     If Not Me.m_puzzle.DirectionAcross Then
                         If Me.m_down.ClueNo <> Me.m_puzzle.ClueNo Then
+                            Me.m_down.ClueNo = Me.m_puzzle.ClueNo
                         Else
                             If Not Me.m_down.EnsureVisible Then
                                 Me.m_down.RefreshLines()
@@ -890,10 +891,10 @@ Public Class frmPuzzle
         Dim selectedClue As _mcInstance.Clue
 
         If _Across Then
-            selectedClue = Me.m_puzzle.AcrossClues.GetClue(_ClueNumber)
+            selectedClue = Me.m_puzzle.CluesAcross.GetClue(_ClueNumber)
             Me.clueBox.Display("A" & selectedClue.ClueNo & ". ", selectedClue.Text)
         Else
-            selectedClue = Me.m_puzzle.DownClues.GetClue(_ClueNumber)
+            selectedClue = Me.m_puzzle.CluesDown.GetClue(_ClueNumber)
             Me.clueBox.Display("D" & selectedClue.ClueNo & ". ", selectedClue.Text)
         End If
     End Sub
