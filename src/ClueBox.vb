@@ -28,11 +28,13 @@ Public Class ClueBox
     Public Sub New(ByVal fontName As String)
         MyBase.new()
         Me.fontName = fontName
+        Me.Font = New Font(fontName, MIN_FONT_SIZE, FontStyle.Regular)
     End Sub
 
     Public Sub New()
         MyBase.new()
         Me.fontName = "Tahoma"
+        Me.Font = New Font(Me.fontName, MIN_FONT_SIZE, FontStyle.Regular)
     End Sub
 
     Public WriteOnly Property SeperateNumber() As Boolean

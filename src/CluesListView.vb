@@ -47,11 +47,11 @@ Public NotInheritable Class CluesListView
         ' Font used to display events. Font of the class is used to 
         ' display non-finished clue
         If Not clueFont Is Nothing Then
-            ' Replaces the default font. FontUnfinishedClue then shares the control's font.
+            ' Replaces the default font. FontUnfinishedClue then takes a copy of the control's font.
             Me.Font.Dispose()
             Me.Font = clueFont
         End If
-        FontUnfinishedClue = Me.Font
+        FontUnfinishedClue = New Font(Me.Font.Name, Me.Font.Size, Me.Font.Style)
         FontFinishedClue = New Font(Me.Font.Name, Me.Font.Size, FontStyle.Strikeout)
     End Sub
 
@@ -218,6 +218,13 @@ Public NotInheritable Class CluesListView
             Exit Sub
         End If
     End Sub
+
+    ''' <summary>
+    ''' Desktop Windows Forms moves the focus on the arrow keys unless the control takes them.
+    ''' </summary>
+    Protected Overrides Function IsInputKey(ByVal keyData As Keys) As Boolean
+        Return True
+    End Function
 
     ''' <summary>
     ''' Only the selection moves here. Up and Down skip continuation lines.
@@ -487,7 +494,7 @@ Public NotInheritable Class CluesListView
 
             ' measure number of line which the control has
             Dim splitLine As New SplitLines(screenBufferGraphics, (Bounds.Width - Me.TextLeftPosition - Me.vsb.Width) - Me.TextTopPady * 2)
-            splitLine.Font = Me.Font
+            splitLine.Font = New Font(Me.Font.Name, Me.Font.Size, Me.Font.Style)
 
             Me.needsClueNoPositions.Clear()
             Me.itemArray.Clear()

@@ -1542,9 +1542,16 @@ Public MustInherit Class Puzzle
 #End Region
 
 #Region "key down"
+    ''' <summary>
+    ''' Desktop Windows Forms moves the focus on the arrow keys unless the control takes them.
+    ''' </summary>
+    Protected Overrides Function IsInputKey(ByVal keyData As Keys) As Boolean
+        Return True
+    End Function
+
     Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
 
-        Select Case e.KeyValue
+        Select Case e.KeyCode
 
             Case Keys.OemOpenBrackets
                 e.Handled = True

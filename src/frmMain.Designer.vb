@@ -79,6 +79,7 @@ Partial Public Class frmMain
         '
         Me.ClientSize = New System.Drawing.Size(234, 272)
         Me.Controls.Add(Me.dltPuzzles)
+        Me.KeyPreview = True
         Me.Menu = Me.mnuMain
         Me.Text = "Mobile Crossword"
 

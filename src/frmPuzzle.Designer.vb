@@ -365,6 +365,7 @@ Partial Class frmPuzzle
         Me.tbrMain.Buttons.Add(Me.tbbCrossword)
         Me.tbrMain.Buttons.Add(Me.tbbAcross)
         Me.tbrMain.Buttons.Add(Me.tbbDown)
+        Me.tbrMain.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'tbbCrossword
         '
