@@ -133,16 +133,16 @@ Public NotInheritable Class FormatPUZ
                    & "Possible reasons: Not a Across Lite .PUZ puzzle file; or file is corrupt.", MsgBoxStyle.Exclamation, [Const].APP_NAME)
         End Try
 
-        'Answer key
-        For i As Integer = 0 To Cells.Length - 1
-            ' Only the first cell of type Blank decides HasAnswers for the whole puzzle.
-            If Cells(i).CellType = CellType.Blank Then
-                HasAnswers = Cells(i).Answer <> " "c
-                Exit For
-            End If
-        Next
-
         If GridWidth <> 0 Then
+            'Answer key
+            For i As Integer = 0 To Cells.Length - 1
+                ' Only the first cell of type Blank decides HasAnswers for the whole puzzle.
+                If Cells(i).CellType = CellType.Blank Then
+                    HasAnswers = Cells(i).Answer <> " "c
+                    Exit For
+                End If
+            Next
+
             If BFR = 888 AndAlso GameOptions.DeleteAfterConversion Then
                 Save()
                 ' A failed delete is ignored, so the puzzle still loads after it has been saved.

@@ -44,7 +44,7 @@ Module Ui
     Function Press(ByVal caption As String) As Action(Of Form)
         Return Sub(f)
                    Messages.Add(Describe(f))
-                   Dim button As Button = Find(Of Button)(f, Function(b) b.Text = caption)
+                   Dim button As Button = Find(Of Button)(f, Function(b) b.Text.Replace("&", "") = caption)
                    Assert.True(button IsNot Nothing, "no button " & caption & " on " & Describe(f))
                    button.PerformClick()
                End Sub
