@@ -208,7 +208,8 @@ Public Class frmMain
             Else
                 Me.Text = dlgNewPuzzle.Text
                 dlgNewPuzzle.Dispose()
-                Me.Close()
+                ' Closed from the message loop, as Mono cannot show a form closed during Load.
+                Me.BeginInvoke(New MethodInvoker(AddressOf Close))
                 Return
             End If
 
@@ -280,7 +281,7 @@ Public Class frmMain
             m_puzzleDialog.ShowDialog()
 
             If m_puzzleDialog Is Nothing Then
-                Me.Close()
+                Me.BeginInvoke(New MethodInvoker(AddressOf Close))
                 Return
             Else
                 dltPuzzles.Refresh()

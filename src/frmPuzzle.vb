@@ -960,7 +960,8 @@ Public Class frmPuzzle
             Me.notepadForm.Dispose()
             Me.notepadForm = Nothing
         End If
-        If Not Me.Focus Then
+        ' Under Mono a form whose grid has the focus cannot take it itself, yet it still holds it.
+        If Not Me.Focus AndAlso Not Me.ContainsFocus Then
             RaiseEvent ShortCutClose()
         End If
         ' The input panel is closed when the form closes.

@@ -28,9 +28,10 @@ Namespace InTheHand.Windows.Forms
             End Get
         End Property
 
-        Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
-            MyBase.OnHandleCreated(e)
-            Refresh()
+        ''' <summary>Lists the folder as soon as the list is shown.</summary>
+        Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+            MyBase.OnVisibleChanged(e)
+            If Visible Then Refresh()
         End Sub
 
         ''' <summary>Lists the folder again.</summary>

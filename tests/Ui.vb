@@ -14,18 +14,34 @@ Module Ui
         Dim visible As New List(Of Form)(Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible))
         Dim unexpected As New List(Of String)
         Dim timer As New Timer With {.Interval = 40}
+        Dim deadline As Date = Date.Now.AddSeconds(30)
         AddHandler timer.Tick,
             Sub()
                 visible.RemoveAll(Function(f) Not f.Visible)
+                If Date.Now > deadline Then
+                    ' Nothing answered in time: close what is open so that the test ends.
+                    For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToList()
+                        unexpected.Add("still open: " & Describe(f))
+                        f.Close()
+                    Next
+                    Return
+                End If
                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                    If f.Visible AndAlso Not visible.Contains(f) Then
+                    If f.Visible AndAlso f.Enabled AndAlso Not visible.Contains(f) Then
                         visible.Add(f)
                         If pending.Count = 0 Then
                             unexpected.Add(f.GetType().Name & ": " & Describe(f))
                             f.BeginInvoke(New Action(AddressOf f.Close))
                         Else
                             Dim answer As Action(Of Form) = pending.Dequeue()
-                            f.BeginInvoke(Sub() answer(f))
+                            f.BeginInvoke(Sub()
+                                              Try
+                                                  answer(f)
+                                              Catch ex As Exception
+                                                  unexpected.Add(Describe(f) & ": " & ex.ToString())
+                                                  f.Close()
+                                              End Try
+                                          End Sub)
                         End If
                     End If
                 Next
