@@ -2496,7 +2496,7 @@ Public MustInherit Class Puzzle
 
         ' Reveal all letters
         For i = 0 To _cells.Length - 1
-            If _cells(i).CellType = Common.CellType.Blank AndAlso InsertLetter(i, _cells(i).Answer) Then ' If letter has changed then...
+            If _cells(i).CellType = Common.CellType.Blank AndAlso _cells(i).Letter <> _cells(i).Answer AndAlso InsertLetter(i, _cells(i).Answer) Then ' If letter has changed then...
                 _cells(i).CellState = Common.CellState.Revealed
                 _cells(i).Pen = True
                 DrawCell(i)

@@ -52,7 +52,7 @@ Module Ui
         Finally
             timer.Dispose()
         End Try
-        Assert.Empty(unexpected)
+        Assert.True(unexpected.Count = 0, String.Join(vbLf, unexpected))
         Assert.Empty(pending)
     End Sub
 
