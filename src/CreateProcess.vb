@@ -1,5 +1,5 @@
 Public Class CreateProcess
-    Private Class PROCESS_INFORMATION
+    <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential)> Private Class PROCESS_INFORMATION
         Public hProcess As IntPtr
         Public hThread As IntPtr
         Public ProcessId As Integer

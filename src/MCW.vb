@@ -144,7 +144,10 @@ Module MCW
     Private Function SHGetSpecialFolderPath(ByVal hwndOwner As Integer, ByVal lpszPath As String, ByVal nFolder As SpecialDirectories, ByVal fCreate As Boolean) As Boolean
     End Function
 
-    Private Declare Function FindWindow Lib "CoreDll.dll" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    ' Not a Declare: Mono cannot pass a Nothing class name as the string reference a Declare makes.
+    <DllImport("CoreDll.dll")> _
+    Private Function FindWindow(ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    End Function
 
     Private Declare Function SetForegroundWindow Lib "CoreDll.dll" (ByVal hWnd As IntPtr) As Boolean
 
