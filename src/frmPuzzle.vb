@@ -453,6 +453,17 @@ Public Class frmPuzzle
     Private imgList As ImageList
 
     ''' <summary>
+    ''' On the Pocket PC the menu and the toolbar lie outside the form, so its Height is the room for
+    ''' the clue box, the grid and the lists. Under Mono both take part of the form, and this gives
+    ''' the room that is left.
+    ''' </summary>
+    Public Shadows ReadOnly Property Height() As Integer
+        Get
+            Return Me.ClientSize.Height - Me.tbrMain.Height
+        End Get
+    End Property
+
+    ''' <summary>
     ''' LastPuzzle is cleared while this form is open and is set again in Puzzle_Close.
     ''' </summary>
     Public Sub New(ByVal parent As frmMain)

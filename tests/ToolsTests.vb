@@ -58,7 +58,7 @@ Public Class ToolsTests
                   Sub(f)
                       Click(f, "mnuToolsPuzzleOptions")
                       Dim box As Control = DirectCast(Member(f, "clueBox"), Control)
-                      Assert.Equal(f.Height - box.Height, box.Top)
+                      Assert.Equal(f.ClientSize.Height - DirectCast(Member(f, "tbrMain"), ToolBar).Height, box.Bottom)
                       Assert.Equal(0, PuzzleOf(f).Top)
                       Assert.Equal(Color.Red.ToArgb(), DirectCast(Member(PuzzleOf(f), "letterBrush"), SolidBrush).Color.ToArgb())
                   End Sub,

@@ -1,0 +1,101 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Threading
+
+''' <summary>The download dialog, opened from the Tools menus.</summary>
+Public Class DownloadTests
+    Private Shared ReadOnly Links As String = Path.Combine([Const].STARTUP_PATH, "PuzzleURLS.dat")
+
+    Private Shared Function LinkList(ByVal dialog As Form) As ListBox
+        Return DirectCast(Member(dialog, "lbxPuzzleLinks"), ListBox)
+    End Function
+
+    Private Shared Function Fill(ByVal name As String, ByVal url As String) As Action(Of Form)
+        Return Sub(edit)
+                   DirectCast(Member(edit, "tbxName"), TextBox).Text = name
+                   DirectCast(Member(edit, "tbxURL"), TextBox).Text = url
+                   Press("OK")(edit)
+               End Sub
+    End Function
+
+    <Fact>
+    Sub PuzzleLinksAreAddedEditedDeletedAndKept()
+        IO.File.Delete(Links)
+        Dim okAtFirst As Boolean = True
+        Ui.Run(Sub() Click(New frmMain, "mnuToolsGetViaEmail"),
+               Check(Sub(dialog)
+                         Press("Add…")(dialog)
+                         Press("Add…")(dialog)
+                         LinkList(dialog).SelectedIndex = 0
+                         Assert.Equal("http://a.example/1.puz", DirectCast(Member(dialog, "tbxURL"), TextBox).Text)
+                         Assert.True(DirectCast(Member(dialog, "btnDownload"), Button).Enabled)
+                         Click(dialog, "cmuEdit")
+                         LinkList(dialog).SelectedIndex = 0
+                         Click(dialog, "cmuDelete")
+                     End Sub),
+               Sub(edit)
+                   okAtFirst = DirectCast(Member(edit, "btnAddOK"), Button).Enabled
+                   Fill("First", "http://a.example/1.puz")(edit)
+               End Sub,
+               Fill("Second", "http://b.example/2.puz"),
+               Sub(edit)
+                   Assert.Equal("First", DirectCast(Member(edit, "tbxName"), TextBox).Text)
+                   Fill("Renamed", "http://a.example/3.puz")(edit)
+               End Sub,
+               Press("Yes"), Press("Yes"))
+        Assert.False(okAtFirst)
+        Assert.Equal("Renamed" & vbLf & "http://a.example/3.puz", IO.File.ReadAllText(Links))
+        Dim listed() As String = Nothing
+        Ui.Run(Sub() Click(New frmMain, "mnuToolsGetViaEmail"), Check(Sub(dialog) listed = LinkList(dialog).Items.Cast(Of Object).Select(Function(i) i.ToString()).ToArray()), Press("Yes"))
+        Assert.Equal({"Renamed"}, listed)
+    End Sub
+
+    <Fact>
+    Sub TheChosenPuzzleIsDownloadedAndSavedUnderItsName()
+        Dim port As Integer
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        port = DirectCast(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        Dim server As New HttpListener()
+        server.Prefixes.Add("http://127.0.0.1:" & port & "/")
+        server.Start()
+        Dim serving As New Thread(Sub()
+                                      Dim context As HttpListenerContext = server.GetContext()
+                                      context.Response.AddHeader("Content-Disposition", "attachment; filename=today.puz")
+                                      Dim body() As Byte = Text.Encoding.ASCII.GetBytes("PUZZLE")
+                                      context.Response.OutputStream.Write(body, 0, body.Length)
+                                      context.Response.Close()
+                                  End Sub)
+        serving.Start()
+        Dim folder As String = Puzzles.Folder()
+        Dim current As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = folder
+        IO.File.WriteAllText(Links, "Today" & vbLf & "http://127.0.0.1:" & port & "/today")
+        Ui.Messages.Clear()
+        Dim dialog As Form = Nothing
+        Dim puzzle As New frmPuzzle(New frmMain)
+        Try
+            Assert.True(puzzle.Open(Puzzles.Xpf(Path.Combine(folder, "pets.xpf"))))
+            Ui.Run(Sub() puzzle.ShowDialog(),
+                   Check(Sub(f) Click(f, "mnuToolsDownloads")),
+                   Sub(d)
+                       dialog = d
+                       LinkList(d).SelectedIndex = 0
+                       Press("Download")(d)
+                   End Sub,
+                   Press("OK"),
+                   Sub(box)
+                       Press("OK")(box)
+                       dialog.BeginInvoke(New MethodInvoker(AddressOf dialog.Close))
+                   End Sub,
+                   Press("Yes"))
+        Finally
+            Environment.CurrentDirectory = current
+            serving.Join(5000)
+            server.Close()
+        End Try
+        Assert.Equal("PUZZLE", IO.File.ReadAllText(Path.Combine(folder, "today.puz")))
+        Assert.Equal("File saved", Ui.Messages(2))
+    End Sub
+End Class
