@@ -1,12 +1,4 @@
 Public Class PuzzleFileTests
-    Private Shared Function PuzzleOf(ByVal form As frmPuzzle) As Puzzle
-        Return DirectCast(Member(form, "m_puzzle"), Puzzle)
-    End Function
-
-    Private Shared Function Cells(ByVal form As frmPuzzle) As Puzzle.Cell()
-        Return DirectCast(Member(PuzzleOf(form), "Cells"), Puzzle.Cell())
-    End Function
-
     ''' <summary>Opens file in a new puzzle window, answering any message box with OK.</summary>
     Private Shared Function Open(ByVal file As String, ByRef form As frmPuzzle, ByVal ParamArray answers() As Action(Of Form)) As Boolean
         Dim result As Boolean
@@ -68,7 +60,7 @@ Public Class PuzzleFileTests
         Dim file As String = Path.Combine(Puzzles.Folder(), "pets.xpf")
         Puzzles.Xpf(file, "cC0XA1TT3 O0#   A0 W0 E0 B2")
         Assert.True(Open(file, form))
-        Dim cells() As Puzzle.Cell = PuzzleFileTests.Cells(form)
+        Dim cells() As Puzzle.Cell = Puzzles.Cells(form)
         Assert.Equal("CXT", cells(0).Letter & cells(1).Letter & cells(2).Letter)
         Assert.False(cells(0).Pen)
         Assert.True(cells(1).Pen)

@@ -39,4 +39,21 @@ Module Puzzles
         IO.File.WriteAllBytes(file, data.Take(If(cutTo > 0, cutTo, data.Count)).ToArray())
         Return file
     End Function
+
+    ''' <summary>Opens the puzzle, with the given grid if any, in a new puzzle window.</summary>
+    Function OpenPets(Optional ByVal grid As String = Nothing, Optional ByRef file As String = Nothing) As frmPuzzle
+        Dim form As New frmPuzzle(New frmMain)
+        file = Path.Combine(Folder(), "pets.xpf")
+        If grid Is Nothing Then Xpf(file) Else Xpf(file, grid)
+        Assert.True(form.Open(file))
+        Return form
+    End Function
+
+    Function PuzzleOf(ByVal form As Form) As Puzzle
+        Return DirectCast(Member(form, "m_puzzle"), Puzzle)
+    End Function
+
+    Function Cells(ByVal form As Form) As Puzzle.Cell()
+        Return DirectCast(Member(PuzzleOf(form), "Cells"), Puzzle.Cell())
+    End Function
 End Module

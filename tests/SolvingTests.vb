@@ -1,28 +1,5 @@
 ''' <summary>Solving in the puzzle window, through the grid's key and mouse handlers and the menus.</summary>
 Public Class SolvingTests
-    Private Shared Function OpenPets(Optional ByVal grid As String = Nothing) As frmPuzzle
-        Dim form As New frmPuzzle(New frmMain)
-        Dim file As String = Path.Combine(Puzzles.Folder(), "pets.xpf")
-        If grid Is Nothing Then Puzzles.Xpf(file) Else Puzzles.Xpf(file, grid)
-        Assert.True(form.Open(file))
-        Return form
-    End Function
-
-    ''' <summary>Shows the puzzle window and runs test in it; answers take the message boxes it shows.</summary>
-    Private Shared Sub Shown(ByVal form As frmPuzzle, ByVal test As Action(Of Form), ByVal ParamArray answers() As Action(Of Form))
-        Ui.Messages.Clear()
-        Ui.Run(Sub() form.ShowDialog(), {Check(test)}.Concat(answers).ToArray())
-        form.Dispose()
-    End Sub
-
-    Private Shared Function PuzzleOf(ByVal form As Form) As Puzzle
-        Return DirectCast(Member(form, "m_puzzle"), Puzzle)
-    End Function
-
-    Private Shared Function Cells(ByVal form As Form) As Puzzle.Cell()
-        Return DirectCast(Member(PuzzleOf(form), "Cells"), Puzzle.Cell())
-    End Function
-
     Private Shared Function Letters(ByVal form As Form) As String
         Return New String(Cells(form).Select(Function(c) If(c.CellType = CellType.Blank, c.Letter, "#"c)).ToArray())
     End Function

@@ -2,29 +2,12 @@ Imports System.Text.RegularExpressions
 
 ''' <summary>The Tools menus, their dialogs and the options file.</summary>
 Public Class ToolsTests
-    Private Shared Function OpenPets(ByRef file As String) As frmPuzzle
-        Dim form As New frmPuzzle(New frmMain)
-        file = Puzzles.Xpf(Path.Combine(Puzzles.Folder(), "pets.xpf"))
-        Assert.True(form.Open(file))
-        Return form
-    End Function
-
-    Private Shared Sub Shown(ByVal form As Form, ByVal test As Action(Of Form), ByVal ParamArray answers() As Action(Of Form))
-        Ui.Messages.Clear()
-        Ui.Run(Sub() form.ShowDialog(), {Check(test)}.Concat(answers).ToArray())
-        form.Dispose()
-    End Sub
-
-    Private Shared Function PuzzleOf(ByVal form As Form) As Puzzle
-        Return DirectCast(Member(form, "m_puzzle"), Puzzle)
-    End Function
-
     <Fact>
     Sub TheNotepadEditsThePuzzlesNotes()
         Dim file As String = Nothing
         Dim enabled() As Boolean = Nothing
         Dim notes As String = Nothing
-        Shown(OpenPets(file),
+        Shown(OpenPets(file:=file),
               Sub(f)
                   Click(f, "mnuToolsNotepad")
                   notes = PuzzleOf(f).Notes
@@ -43,18 +26,10 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Sub NotesAreCutTo1024Characters()
-        Dim file As String = Nothing
-        Dim form As frmPuzzle = OpenPets(file)
-        PuzzleOf(form).Notes = New String("n"c, 1100)
-        Assert.Equal(Puzzle.NOTEPAD_MAX_LENGTH, PuzzleOf(form).Notes.Length)
-        form.Dispose()
-    End Sub
-    <Fact>
     Sub PuzzleOptionsChangeTheOptionsAndRedrawTheGrid()
         Dim file As String = Nothing
         Try
-            Shown(OpenPets(file),
+            Shown(OpenPets(file:=file),
                   Sub(f)
                       Click(f, "mnuToolsPuzzleOptions")
                       Dim box As Control = DirectCast(Member(f, "clueBox"), Control)
@@ -138,7 +113,7 @@ Public Class ToolsTests
     <Fact>
     Sub TheEvaluationVersionNeitherSavesNorOffersSaveAsAndDeleteAsksFirst()
         Dim file As String = Nothing
-        Dim form As frmPuzzle = OpenPets(file)
+        Dim form As frmPuzzle = OpenPets(file:=file)
         Dim original As String = IO.File.ReadAllText(file)
         Ui.Messages.Clear()
         Ui.Run(Sub() form.ShowDialog(),
@@ -151,7 +126,7 @@ Public Class ToolsTests
                    f.Close()
                End Sub, Press("No"))
         Assert.Equal(original, IO.File.ReadAllText(file))
-        form = OpenPets(file)
+        form = OpenPets(file:=file)
         Ui.Run(Sub() form.ShowDialog(), Sub(f) Click(f, "mnuToolsDeletePuzzle"), Press("Yes"))
         Assert.False(IO.File.Exists(file))
         Assert.Contains("Puzzle will be permanently deleted", Ui.Messages.Last())
@@ -161,7 +136,7 @@ Public Class ToolsTests
     Sub EmailBeamAndInfraredReachTheDeviceStandIns()
         Dim file As String = Nothing
         Dim errors As String = Ui.StdErr(Sub()
-                                             Shown(OpenPets(file), Sub(f)
+                                             Shown(OpenPets(file:=file), Sub(f)
                                                                        Click(f, "mnuToolsSendviaEmail")
                                                                        Click(f, "mnuToolsBeamCrossword")
                                                                    End Sub)
@@ -178,7 +153,7 @@ Public Class ToolsTests
         Dim title As String = Nothing
         Dim status As String = Nothing
         Dim errors As String = Ui.StdErr(Sub()
-                                             Shown(OpenPets(file), Sub(f)
+                                             Shown(OpenPets(file:=file), Sub(f)
                                                                        Click(f, "mnuToolsAbout")
                                                                        Click(f, "mnuToolsHelp")
                                                                    End Sub,

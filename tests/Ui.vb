@@ -56,6 +56,13 @@ Module Ui
         Assert.Empty(pending)
     End Sub
 
+    ''' <summary>Shows form and runs test in it; answers take the forms and message boxes it opens.</summary>
+    Sub Shown(ByVal form As Form, ByVal test As Action(Of Form), ByVal ParamArray answers() As Action(Of Form))
+        Messages.Clear()
+        Run(Sub() form.ShowDialog(), {Check(test)}.Concat(answers).ToArray())
+        form.Dispose()
+    End Sub
+
     ''' <summary>An answer that presses the button with this caption, recording a message box's text.</summary>
     Function Press(ByVal caption As String) As Action(Of Form)
         Return Sub(f)
