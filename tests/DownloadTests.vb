@@ -50,19 +50,21 @@ Public Class DownloadTests
         Assert.Equal({"Renamed"}, listed)
     End Sub
 
-    <Fact>
-    Sub TheChosenPuzzleIsDownloadedAndSavedUnderItsName()
-        Dim port As Integer
+    ''' <summary>
+    ''' Serves one puzzle on this machine, with the given Content-Disposition header if any, and
+    ''' downloads it through the puzzle window's Tools menu; returns the folder it was saved in.
+    ''' </summary>
+    Private Shared Function Download(ByVal disposition As String) As String
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
         probe.Start()
-        port = DirectCast(probe.LocalEndpoint, IPEndPoint).Port
+        Dim port As Integer = DirectCast(probe.LocalEndpoint, IPEndPoint).Port
         probe.Stop()
         Dim server As New HttpListener()
         server.Prefixes.Add("http://127.0.0.1:" & port & "/")
         server.Start()
         Dim serving As New Thread(Sub()
                                       Dim context As HttpListenerContext = server.GetContext()
-                                      context.Response.AddHeader("Content-Disposition", "attachment; filename=today.puz")
+                                      If disposition IsNot Nothing Then context.Response.AddHeader("Content-Disposition", disposition)
                                       Dim body() As Byte = Text.Encoding.ASCII.GetBytes("PUZZLE")
                                       context.Response.OutputStream.Write(body, 0, body.Length)
                                       context.Response.Close()
@@ -74,28 +76,35 @@ Public Class DownloadTests
         IO.File.WriteAllText(Links, "Today" & vbLf & "http://127.0.0.1:" & port & "/today")
         Ui.Messages.Clear()
         Dim dialog As Form = Nothing
-        Dim puzzle As New frmPuzzle(New frmMain)
         Try
-            Assert.True(puzzle.Open(Puzzles.Xpf(Path.Combine(folder, "pets.xpf"))))
-            Ui.Run(Sub() puzzle.ShowDialog(),
-                   Check(Sub(f) Click(f, "mnuToolsDownloads")),
-                   Sub(d)
-                       dialog = d
-                       LinkList(d).SelectedIndex = 0
-                       Press("Download")(d)
-                   End Sub,
-                   Press("OK"),
-                   Sub(box)
-                       Press("OK")(box)
-                       dialog.BeginInvoke(New MethodInvoker(AddressOf dialog.Close))
-                   End Sub,
-                   Press("Yes"))
+            Ui.Shown(Puzzles.OpenPets(), Sub(f) Click(f, "mnuToolsDownloads"),
+                     Sub(d)
+                         dialog = d
+                         LinkList(d).SelectedIndex = 0
+                         Press("Download")(d)
+                     End Sub,
+                     Press("OK"),
+                     Sub(box)
+                         Press("OK")(box)
+                         dialog.BeginInvoke(New MethodInvoker(AddressOf dialog.Close))
+                     End Sub,
+                     Press("Yes"))
         Finally
             Environment.CurrentDirectory = current
             serving.Join(5000)
             server.Close()
         End Try
-        Assert.Equal("PUZZLE", IO.File.ReadAllText(Path.Combine(folder, "today.puz")))
         Assert.Equal("File saved", Ui.Messages(2))
+        Return folder
+    End Function
+
+    <Fact>
+    Sub TheChosenPuzzleIsDownloadedAndSavedUnderItsName()
+        Assert.Equal("PUZZLE", IO.File.ReadAllText(Path.Combine(Download("attachment; filename=today.puz"), "today.puz")))
+    End Sub
+
+    <Fact>
+    Sub ADownloadWithoutANameIsSavedAsFileBin()
+        Assert.Equal("PUZZLE", IO.File.ReadAllText(Path.Combine(Download(Nothing), "file.bin")))
     End Sub
 End Class

@@ -189,6 +189,7 @@ Public Class SolvingTests
                         Type(f, "x")
                         Key(f, Keys.Left)
                         Assert.Equal({True, True, True, True, True}, Popup(f, "mnuPuzzle", items))
+                        Assert.Equal({True, True, True, True, True}, Popup(f, "cmuPuzzle", items.Select(Function(i) i.Replace("mnu", "cmu")).ToArray()))
                         Click(f, "mnuPuzzleCheckCurrentLetter")
                         Assert.Equal(CellState.Wrong, Cells(f)(0).CellState)
                         Assert.Equal({False, False, True, True, True}, Popup(f, "mnuPuzzle", items))

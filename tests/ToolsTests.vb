@@ -15,6 +15,7 @@ Public Class ToolsTests
               Check(Sub(notepad)
                         Dim box As TextBox = DirectCast(Member(notepad, "tbxNotepad"), TextBox)
                         Assert.Equal("Easy", box.Text)
+                        Assert.Equal(1024, box.MaxLength)
                         box.Text = "Bring a pencil"
                         Click(notepad, "cmuNotepadSelectAll")
                         CallMethod(Member(notepad, "cmuNotepad"), "OnPopup", EventArgs.Empty)
@@ -123,8 +124,9 @@ Public Class ToolsTests
                    CallMethod(PuzzleOf(f), "OnKeyPress", New KeyPressEventArgs("c"c))
                    Click(f, "mnuToolsDeletePuzzle")
                    Assert.True(IO.File.Exists(file))
+                   Click(f, "m_mnuToolsRegister")
                    f.Close()
-               End Sub, Press("No"))
+               End Sub, Press("No"), Press("Cancel"))
         Assert.Equal(original, IO.File.ReadAllText(file))
         form = OpenPets(file:=file)
         Ui.Run(Sub() form.ShowDialog(), Sub(f) Click(f, "mnuToolsDeletePuzzle"), Press("Yes"))
