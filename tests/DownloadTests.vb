@@ -69,6 +69,7 @@ Public Class DownloadTests
                                       context.Response.OutputStream.Write(body, 0, body.Length)
                                       context.Response.Close()
                                   End Sub)
+        serving.IsBackground = True
         serving.Start()
         Dim folder As String = Puzzles.Folder()
         Dim current As String = Environment.CurrentDirectory
