@@ -10,8 +10,13 @@ Public Class StartTests
 
     ''' <summary>Starts the program as a user does, with the state of a new process.</summary>
     Private Shared Sub Start(ByVal args() As String, ByVal ParamArray answers() As Action(Of Form))
+        StartAfter("", args, answers)
+    End Sub
+
+    ''' <summary>Starts the program as a user does, with lastPuzzle remembered from an earlier run.</summary>
+    Private Shared Sub StartAfter(ByVal lastPuzzle As String, ByVal args() As String, ByVal ParamArray answers() As Action(Of Form))
         GetType(frmMain).GetField("sLaunchFile", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Nothing)
-        GameOptions.LastPuzzle = ""
+        GameOptions.LastPuzzle = lastPuzzle
         Ui.Run(Sub() frmMain.Main(args), answers)
     End Sub
 
@@ -113,9 +118,7 @@ Public Class StartTests
         Start({file}, Press("Play"), Check(Sub(puzzle) caption = puzzle.Text), Check(Sub(main) Return))
         Assert.Equal("MC: given", caption)
         caption = Nothing
-        GetType(frmMain).GetField("sLaunchFile", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Nothing)
-        GameOptions.LastPuzzle = Puzzles.Xpf(Path.Combine(Puzzles.Folder(), "last.xpf"))
-        Ui.Run(Sub() frmMain.Main({}), Press("Play"), Check(Sub(puzzle) caption = puzzle.Text), Check(Sub(main) Return))
+        StartAfter(Puzzles.Xpf(Path.Combine(Puzzles.Folder(), "last.xpf")), {}, Press("Play"), Check(Sub(puzzle) caption = puzzle.Text), Check(Sub(main) Return))
         Assert.Equal("MC: last", caption)
     End Sub
 
