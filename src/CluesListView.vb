@@ -50,6 +50,9 @@ Public NotInheritable Class CluesListView
             ' Replaces the default font. FontUnfinishedClue then takes a copy of the control's font.
             Me.Font.Dispose()
             Me.Font = clueFont
+        Else
+            ' The device's font, Tahoma 9: Mono draws no strike-out line at the desktop's 8.25 points.
+            Me.Font = New Font("Tahoma", 9, FontStyle.Regular)
         End If
         FontUnfinishedClue = New Font(Me.Font.Name, Me.Font.Size, Me.Font.Style)
         FontFinishedClue = New Font(Me.Font.Name, Me.Font.Size, FontStyle.Strikeout)

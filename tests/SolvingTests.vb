@@ -12,6 +12,19 @@ Public Class SolvingTests
         Return CStr(Member(Member(form, "clueBox"), "clueNumber")) & String.Join(" ", DirectCast(Member(Member(form, "clueBox"), "lines"), String()))
     End Function
 
+    ''' <summary>The longest run of text pixels along a row of the first clue: a strike-out line spans the word.</summary>
+    Private Shared Function LongestTextRun(ByVal image As Bitmap, ByVal rowHeight As Integer) As Integer
+        Dim longest As Integer = 0
+        For y As Integer = 0 To rowHeight - 1
+            Dim run As Integer = 0
+            For x As Integer = 30 To image.Width - 1
+                run = If(image.GetPixel(x, y) = image.GetPixel(28, y), 0, run + 1)
+                longest = Math.Max(longest, run)
+            Next
+        Next
+        Return longest
+    End Function
+
     Private Shared Sub Key(ByVal form As Form, ByVal keyData As Keys)
         CallMethod(PuzzleOf(form), "OnKeyDown", New KeyEventArgs(keyData))
     End Sub
@@ -147,7 +160,7 @@ Public Class SolvingTests
                         Dim across As Control = DirectCast(Member(f, "m_across"), Control)
                         Assert.True(across.Visible)
                         Assert.False(PuzzleOf(f).Visible)
-                        Assert.True(DirectCast(Member(across, "FontFinishedClue"), Font).Strikeout)
+                        Assert.InRange(LongestTextRun(DirectCast(Member(across, "screenBufferImage"), Bitmap), CInt(Member(across, "yellowHeight"))), 20, 200)
                         Assert.Equal(ClueState.Completed, DirectCast(Member(across, "m_Clues"), Clue())(0).ClueState)
                         CallMethod(across, "OnKeyDown", New KeyEventArgs(Keys.Down))
                         CallMethod(across, "OnKeyDown", New KeyEventArgs(Keys.Down))
