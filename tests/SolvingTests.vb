@@ -12,13 +12,15 @@ Public Class SolvingTests
         Return CStr(Member(Member(form, "clueBox"), "clueNumber")) & String.Join(" ", DirectCast(Member(Member(form, "clueBox"), "lines"), String()))
     End Function
 
-    ''' <summary>The longest run of text pixels along a row of the first clue: a strike-out line spans the word.</summary>
-    Private Shared Function LongestTextRun(ByVal image As Bitmap, ByVal rowHeight As Integer) As Integer
+    ''' <summary>The longest run of text pixels along a row of a clue list's first clue, right of its number: a strike-out line spans the word.</summary>
+    Private Shared Function LongestTextRun(ByVal list As Control) As Integer
+        Dim image As Bitmap = DirectCast(Member(list, "screenBufferImage"), Bitmap)
+        Dim left As Integer = CInt(Member(list, "TextLeftPosition"))
         Dim longest As Integer = 0
-        For y As Integer = 0 To rowHeight - 1
+        For y As Integer = 0 To CInt(Member(list, "yellowHeight")) - 1
             Dim run As Integer = 0
-            For x As Integer = 30 To image.Width - 1
-                run = If(image.GetPixel(x, y) = image.GetPixel(28, y), 0, run + 1)
+            For x As Integer = left To image.Width - 1
+                run = If(image.GetPixel(x, y) = image.GetPixel(left - 2, y), 0, run + 1)
                 longest = Math.Max(longest, run)
             Next
         Next
@@ -160,7 +162,7 @@ Public Class SolvingTests
                         Dim across As Control = DirectCast(Member(f, "m_across"), Control)
                         Assert.True(across.Visible)
                         Assert.False(PuzzleOf(f).Visible)
-                        Assert.InRange(LongestTextRun(DirectCast(Member(across, "screenBufferImage"), Bitmap), CInt(Member(across, "yellowHeight"))), 20, 200)
+                        Assert.InRange(LongestTextRun(across), 20, 200)
                         Assert.Equal(ClueState.Completed, DirectCast(Member(across, "m_Clues"), Clue())(0).ClueState)
                         CallMethod(across, "OnKeyDown", New KeyEventArgs(Keys.Down))
                         CallMethod(across, "OnKeyDown", New KeyEventArgs(Keys.Down))
