@@ -13,20 +13,24 @@ Public Class AlignAndClickableLabel
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim g As Graphics = Graphics.FromImage(Me.displayBuffer)
+        Dim backBrush As New SolidBrush(Me.BackColor)
+        Dim textBrush As New SolidBrush(Me.ForeColor)
         ' The whole buffer is refilled so that longer earlier text leaves no trace.
-        g.FillRectangle(New SolidBrush(Me.BackColor), Me.ClientRectangle)
+        g.FillRectangle(backBrush, Me.ClientRectangle)
         Dim textRect As Size = g.MeasureString(Me.Text, Me.Font).ToSize
         If Me.TextAlign = HorizontalAlignment.Right Then
             ' Right alignment keeps a 2 px margin. The text is centred vertically: Height 20 and
             ' text height 14 give y 3.
-            g.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), Me.Width - textRect.Width - 2, (Me.Height - textRect.Height) / 2)
+            g.DrawString(Me.Text, Me.Font, textBrush, Me.Width - textRect.Width - 2, (Me.Height - textRect.Height) / 2)
         ElseIf Me.TextAlign = HorizontalAlignment.Left Then
-            g.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), 1, (Me.Height - textRect.Height) / 2)
+            g.DrawString(Me.Text, Me.Font, textBrush, 1, (Me.Height - textRect.Height) / 2)
         Else
             ' Width 100 and text width 40 give x 30.
-            g.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), (Me.Width - textRect.Width) / 2, (Me.Height - textRect.Height) / 2)
+            g.DrawString(Me.Text, Me.Font, textBrush, (Me.Width - textRect.Width) / 2, (Me.Height - textRect.Height) / 2)
         End If
 
+        backBrush.Dispose()
+        textBrush.Dispose()
         g.Dispose()
 
         e.Graphics.DrawImage(Me.displayBuffer, 0, 0)

@@ -39,7 +39,7 @@ Public Module Clipboard
 
     ''' <summary>
     ''' Copies strText to the clipboard as CF_UNICODETEXT. Returns False when the clipboard cannot
-    ''' be opened or the memory cannot be allocated.
+    ''' be opened, the memory cannot be allocated or the data cannot be set.
     ''' </summary>
     Public Function SetData(ByVal strText As String) As Boolean
         Dim hMem As IntPtr
@@ -52,6 +52,7 @@ Public Module Clipboard
         strText &= Chr(0)
         hMem = LocalAlloc(0, 2 * strText.Length)
         If hMem.Equals(IntPtr.Zero) Then
+            CloseClipboard()
             Return False
         End If
 
@@ -66,7 +67,7 @@ Public Module Clipboard
         If hResult.Equals(IntPtr.Zero) Then
             LocalFree(hMem)
         End If
-        Return True
+        Return Not hResult.Equals(IntPtr.Zero)
     End Function
 
     ''' <summary>

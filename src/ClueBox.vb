@@ -51,7 +51,7 @@ Public Class ClueBox
     End Sub
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
-        Me.CreateGraphics.DrawImage(Me.displayBuffer, e.ClipRectangle, e.ClipRectangle, GraphicsUnit.Pixel)
+        e.Graphics.DrawImage(Me.displayBuffer, e.ClipRectangle, e.ClipRectangle, GraphicsUnit.Pixel)
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
@@ -204,8 +204,11 @@ Public Class ClueBox
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Me.linePen.Dispose()
-        Me.displayBuffer.Dispose()
-        Me.displayGraphics.Dispose()
+        ' The buffer exists only once the control has been resized.
+        If Not displayBuffer Is Nothing Then
+            Me.displayBuffer.Dispose()
+            Me.displayGraphics.Dispose()
+        End If
 
         MyBase.Dispose(disposing)
     End Sub

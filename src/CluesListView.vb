@@ -47,8 +47,8 @@ Public NotInheritable Class CluesListView
         ' Font used to display events. Font of the class is used to 
         ' display non-finished clue
         If Not clueFont Is Nothing Then
-            ' Replaces the default font. FontUnfinishedClue then takes a copy of the control's font.
-            Me.Font.Dispose()
+            ' Replaces the default font, which other controls share. FontUnfinishedClue then takes a
+            ' copy of the control's font.
             Me.Font = clueFont
         Else
             ' The device's font, Tahoma 9: Mono draws no strike-out line at the desktop's 8.25 points.
@@ -123,8 +123,8 @@ Public NotInheritable Class CluesListView
         Else
             current_clueNo = CType(itemArray(itemSedIndex), ItemClues).ClueNo
         End If
-        ' With fewer items than rows, at most Count - 1 rows are drawn.
-        If itemArray.Count <= NumberOfRowsToBeRedrawn Then NumberOfRowsToBeRedrawn = itemArray.Count - 1
+        ' No more rows are drawn than there are items from startRow on.
+        If itemArray.Count - startRow < NumberOfRowsToBeRedrawn Then NumberOfRowsToBeRedrawn = itemArray.Count - startRow
         While True
             Dim clueItem As ItemClues = CType(Me.itemArray(startRow), ItemClues)
             ' Lines are compared by absolute number, so every line of the selected clue is
@@ -186,7 +186,7 @@ Public NotInheritable Class CluesListView
             Call ReDrawLines(0, maxLineOnOneScreen, False)
         End If
         'Render the base bitmap on the visible display
-        Me.CreateGraphics().DrawImage(Me.screenBufferImage, e.ClipRectangle, e.ClipRectangle, GraphicsUnit.Pixel)
+        e.Graphics.DrawImage(Me.screenBufferImage, e.ClipRectangle, e.ClipRectangle, GraphicsUnit.Pixel)
     End Sub
 
     Private Sub ScrollChanged(ByVal sender As Object, ByVal e As EventArgs) Handles vsb.ValueChanged
@@ -280,9 +280,9 @@ Public NotInheritable Class CluesListView
                         Else
                             While (True)
                                 tmp_itemNo += 1
-                                ' Reaching the last item means no move, so a trailing dummy line
-                                ' is never selected.
-                                If tmp_itemNo = Me.itemArray.Count - 1 Then
+                                ' Stepping past the last item or onto a trailing dummy line means
+                                ' no move, so the dummy is never selected.
+                                If tmp_itemNo = Me.itemArray.Count OrElse CType(Me.itemArray(tmp_itemNo), ItemClues).ClueNo = 0 Then
                                     tmp_itemNo = -1
                                     Exit While
                                 End If
@@ -398,6 +398,7 @@ Public NotInheritable Class CluesListView
         If mY + current_length >= Me.maxLineOnOneScreen Then
             ' If the clue is below the screen
             Me.itemTopIndex = tmp_itemIndex + current_length - Me.maxLineOnOneScreen + 1
+            If Me.itemTopIndex + Me.maxLineOnOneScreen > Me.itemArray.Count Then Me.itemTopIndex = Me.itemArray.Count - Me.maxLineOnOneScreen
             ReDrawLines(0, Me.maxLineOnOneScreen, False)
         ElseIf tmp_itemIndex < Me.itemTopIndex Then
             ' If the clue is above the screen
@@ -440,7 +441,8 @@ Public NotInheritable Class CluesListView
             Else
                 ' A nonzero value must be a clue number in needsClueNoPositions.
                 Me.itemSedIndex = DirectCast(Me.needsClueNoPositions(Value), Integer)
-                If Not Me.EnsureVisible() Then RefreshLines()
+                Me.EnsureVisible()
+                RefreshLines()
             End If
         End Set
     End Property
@@ -499,6 +501,7 @@ Public NotInheritable Class CluesListView
             Dim splitLine As New SplitLines(screenBufferGraphics, (Bounds.Width - Me.TextLeftPosition - Me.vsb.Width) - Me.TextTopPady * 2)
             splitLine.Font = New Font(Me.Font.Name, Me.Font.Size, Me.Font.Style)
 
+            Dim selectedClueNo As Integer = Me.ClueNo
             Me.needsClueNoPositions.Clear()
             Me.itemArray.Clear()
             For index As Integer = 0 To m_Clues.Length - 1
@@ -515,6 +518,8 @@ Public NotInheritable Class CluesListView
             Next
             splitLine.Dispose()
             yellowHeight = Me.screenBufferGraphics.MeasureString("M", Me.Font).ToSize.Height + textBottomPady
+            ' The chosen clue's first line has moved with the new wrapping.
+            If selectedClueNo <> 0 Then Me.itemSedIndex = DirectCast(Me.needsClueNoPositions(selectedClueNo), Integer)
         End If
         Dim needAddADum As Boolean = False
         ' When the height is not a whole number of rows, the partial row is counted and a blank

@@ -10,13 +10,14 @@ Public Class ColorBox
     End Sub
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         ' Draw a black border around the box
-        Me.CreateGraphics.FillRectangle(blackBrush, 0, 0, Me.Width, Me.Height)
+        e.Graphics.FillRectangle(blackBrush, 0, 0, Me.Width, Me.Height)
         ' Fill the rest of the box with the given color
         Dim colorBrush As New SolidBrush(Me.BackColor)
-        Me.CreateGraphics.FillRectangle(colorBrush, 1, 1, Me.Width - 2, Me.Height - 2)
+        e.Graphics.FillRectangle(colorBrush, 1, 1, Me.Width - 2, Me.Height - 2)
         colorBrush.Dispose()
     End Sub
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         blackBrush.Dispose()
+        MyBase.Dispose(disposing)
     End Sub
 End Class

@@ -156,7 +156,7 @@ Public Class Options
 
     ''' <summary>
     ''' Overwrites the file with XML built by concatenation. The attribute order here must match the
-    ''' positional reads in Read.
+    ''' positional reads in Read. Returns True once the file is written.
     ''' </summary>
     Public Function Write() As Boolean
         Dim myFile As IO.StreamWriter = IO.File.CreateText(cfgFilename)
@@ -165,7 +165,8 @@ Public Class Options
 
             ' Store the values in the .config file
             .WriteLine("<appSettings version=""" & CStr(NODE_VERSION) & """")
-            .WriteLine(" lastPuzzle=""" & lastPuzzle_v & """")
+            ' The path is escaped, as &, " and < are ordinary in file names but not in XML.
+            .WriteLine(" lastPuzzle=""" & Security.SecurityElement.Escape(lastPuzzle_v) & """")
             ' Convert.ToInt16(True) gives 1, not -1 as CInt would, which matches the "0"/"1" that
             ' Read expects.
             .WriteLine(" vsb=""" & CStr(Convert.ToInt16(v_v)) & """")
@@ -190,6 +191,7 @@ Public Class Options
             .Flush()
             .Close()
         End With
+        Return True
     End Function
 
     ' ======================================================================

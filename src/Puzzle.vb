@@ -706,7 +706,7 @@ Public MustInherit Class Puzzle
         gBuffered.DrawImage(MemoryGraphics, offsetPixelX, offsetPixelY, New Rectangle(offsetCellX * _cellSize, offsetCellY * _cellSize, Me.Width, Me.Height), GraphicsUnit.Pixel)
 
         ' draw image to screen
-        Me.CreateGraphics.DrawImage(bmpBuffer, 0, 0)
+        e.Graphics.DrawImage(bmpBuffer, 0, 0)
 
         bmpBuffer.Dispose()
         gBuffered.Dispose()
@@ -1332,8 +1332,8 @@ Public MustInherit Class Puzzle
 
                         Me.EnsureViewable()
 
-                        If checkIfCompleted = True Then
-                            ' A free cell remains, so the clue goes back to Uncompleted.
+                        If checkIfCompleted = True AndAlso Common.GameOptions.SkipToNextBlank Then
+                            ' Skipping stopped at a free cell, so the clue goes back to Uncompleted.
                             Me._cluesAcross.GetClue(Me.HighlightClueNo).ClueState = Common.ClueState.Uncompleted
                         End If
 
@@ -1384,7 +1384,7 @@ Public MustInherit Class Puzzle
 
                         Me.EnsureViewable()
 
-                        If checkIfCompleted = True Then
+                        If checkIfCompleted = True AndAlso Common.GameOptions.SkipToNextBlank Then
                             Me._cluesDown.GetClue(Me.HighlightClueNo).ClueState = Common.ClueState.Uncompleted
                         End If
 
@@ -1445,7 +1445,7 @@ Public MustInherit Class Puzzle
             ' check across
             While True
                 ' An empty or wrong cell leaves the clue uncompleted
-                If _cells(cellNo).Letter = " "c OrElse _cells(cellNo).CellState = Common.CellState.Wrong OrElse Common.GameOptions.SkipToNextBlank = False Then
+                If _cells(cellNo).Letter = " "c OrElse _cells(cellNo).CellState = Common.CellState.Wrong Then
                     If Me._cluesAcross.GetClue(clueIndex).ClueState <> Common.ClueState.Uncompleted Then
                         Me._cluesAcross.GetClue(clueIndex).ClueState = Common.ClueState.Uncompleted
                         RaiseEvent RefreshCLueListView(True)
@@ -1480,7 +1480,7 @@ Public MustInherit Class Puzzle
             ' check down
             While True
                 ' An empty or wrong cell leaves the clue uncompleted
-                If _cells(cellNo).Letter = " "c OrElse _cells(cellNo).CellState = Common.CellState.Wrong OrElse Common.GameOptions.SkipToNextBlank = False Then
+                If _cells(cellNo).Letter = " "c OrElse _cells(cellNo).CellState = Common.CellState.Wrong Then
                     If Me._cluesDown.GetClue(clueIndex).ClueState <> Common.ClueState.Uncompleted Then
                         Me._cluesDown.GetClue(clueIndex).ClueState = Common.ClueState.Uncompleted
                         RaiseEvent RefreshCLueListView(False)

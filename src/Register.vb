@@ -70,7 +70,7 @@ Public Class frmRegister
         End Get
     End Property
 
-    Private Sub Register_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlLine.Resize
+    Private Sub Register_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         If Me.Width = 240 Then
             If Me.pnlLine.Width <> 240 Then
                 Me.pnlLine.Width = Me.Width

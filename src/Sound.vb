@@ -5,6 +5,11 @@ Public Structure Sound
     Private buffer() As Byte
     Private fileName As String
     Private flags As SoundFlag
+    ''' <summary>
+    ''' Asynchronous playback reads the bytes after PlaySound returns, so the last buffer played
+    ''' stays pinned until the next one replaces it.
+    ''' </summary>
+    Private Shared pinnedBuffer As Runtime.InteropServices.GCHandle
 
     Private Enum SoundFlag
         SND_SYNC = &H0 ' play synchronously (default) 
@@ -59,7 +64,10 @@ Public Structure Sound
         If fileName IsNot Nothing Then
             WCE_PlaySound(fileName, IntPtr.Zero, Me.flags Or SoundFlag.SND_FILENAME)
         Else
+            Dim previous As Runtime.InteropServices.GCHandle = pinnedBuffer
+            pinnedBuffer = Runtime.InteropServices.GCHandle.Alloc(Me.buffer, Runtime.InteropServices.GCHandleType.Pinned)
             WCE_PlaySoundBytes(Me.buffer, IntPtr.Zero, Me.flags Or SoundFlag.SND_MEMORY)
+            If previous.IsAllocated Then previous.Free()
         End If
     End Sub
 End Structure

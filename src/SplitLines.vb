@@ -101,7 +101,7 @@ Public Class SplitLines
     End Function
 
     Public Sub Dispose() Implements System.IDisposable.Dispose
-        m_f.Dispose()
+        If m_f IsNot Nothing Then m_f.Dispose()
         m_f = Nothing
     End Sub
 

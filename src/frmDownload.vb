@@ -56,6 +56,8 @@ Partial Public Class frmDownload
     Dim isUpdatePuzzleSources As Boolean = False
 
     Private Sub EditPuzzleLink(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmuEdit.Click
+        ' Only a chosen link can be edited.
+        If Me.lbxPuzzleLinks.SelectedIndex = -1 Then Exit Sub
         Dim addEditForm As New frmDownloadAddEdit
         With addEditForm
             .Text = Me.Text
@@ -69,6 +71,8 @@ Partial Public Class frmDownload
                 Me.lbxPuzzleLinks.Items.RemoveAt(Me.lbxPuzzleLinks.SelectedIndex)   'remove old entry
                 Me.lbxPuzzleLinks.Items.Add(New LinkItem(.tbxName.Text, .tbxURL.Text))    'add new entry
                 isUpdatePuzzleSources = True
+                ' As after a delete, nothing is selected, so Download is turned off.
+                Me.btnDownload.Enabled = False
             End If
 
             ' The caption is restored before the Focus check, because Utility.Activate looks the
@@ -87,6 +91,7 @@ Partial Public Class frmDownload
 
     Private Sub DeletePuzzleLink(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmuDelete.Click
         'delete the selected item in the listbox and the download url
+        If Me.lbxPuzzleLinks.SelectedIndex = -1 Then Exit Sub
         If MsgBox("Puzzle link will be permanently deleted. Continue?", CType(MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, MsgBoxStyle), "Mobile Crossword") = MsgBoxResult.Yes Then
             Me.lbxPuzzleLinks.Items.RemoveAt(Me.lbxPuzzleLinks.SelectedIndex)
             isUpdatePuzzleSources = True
@@ -176,8 +181,8 @@ Partial Public Class frmDownload
     Private Overloads Function DoDownload() As Boolean
         Me.btnDownload.Enabled = False
         ' Download always returns False, so this dialog stays open; the file is saved later in
-        ' HandleRepsonse. Download stays disabled until then, which OnClosing reads as a download
-        ' in progress.
+        ' HandleRepsonse. Download stays disabled until the response arrives, and OnClosing reads
+        ' a disabled Download with a link chosen as a download in progress.
         Dim uri As New Uri(CType(Me.lbxPuzzleLinks.SelectedItem, LinkItem).URL)
         Dim webRequest As HttpWebRequest = _
             CType(HttpWebRequest.Create(uri.ToString), HttpWebRequest)
@@ -195,7 +200,7 @@ Partial Public Class frmDownload
     ''' Runs on a worker thread when the response arrives, so UI work has to go through Me.Invoke.
     ''' </summary>
     Private Overloads Sub HandleRepsonse(ByVal result As IAsyncResult)
-        'me.invoke a eventhandler delegate to restore the previous cursor
+        'me.invoke a eventhandler delegate to restore the previous cursor and the Download button
         Me.Invoke(New EventHandler(AddressOf RestoreCursor))
 
         'end the request on the original request object
@@ -247,17 +252,21 @@ Partial Public Class frmDownload
         Loop Until False
 
         fs.Close()
+        ins.Close()
+        response.Close()
         MessageBox.Show("File saved")
 
     End Sub
 
     Sub RestoreCursor(ByVal sender As Object, ByVal e As EventArgs)
         Cursor.Current = Cursors.Default
+        ' The request has been answered, so another download may start.
+        Me.btnDownload.Enabled = True
     End Sub
 
     Private Sub SavePuzzleLinks()
         'save the contents of the list to txt file in the install dir
-        If isUpdatePuzzleSources AndAlso Me.lbxPuzzleLinks.Items.Count > 0 Then
+        If isUpdatePuzzleSources Then
             Dim item As LinkItem
             Dim sw As StreamWriter = File.CreateText(PUZZLE_SOURCE_FILE_PATH)
             For i As Integer = 0 To Me.lbxPuzzleLinks.Items.Count - 1
@@ -280,7 +289,7 @@ Partial Public Class frmDownload
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
         Me.inpMain.Enabled = False 'removes keyboard
 
-        If Me.btnDownload.Enabled = False Then
+        If Me.btnDownload.Enabled = False AndAlso Me.lbxPuzzleLinks.SelectedIndex <> -1 Then
             If MsgBox("File downloading in progress", CType(MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, MsgBoxStyle), [Const].APP_NAME) = MsgBoxResult.No Then
                 ' Cancelling skips SavePuzzleLinks; the links are saved on a later close.
                 e.Cancel = True 'stop the shutdown

@@ -4,7 +4,8 @@ Partial Public Class frmNotepad
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
         MyBase.Dispose(disposing)
-        inpMain.Dispose()
+        ' A second Dispose finds the panel already released.
+        If inpMain IsNot Nothing Then inpMain.Dispose()
         inpMain = Nothing
     End Sub
 

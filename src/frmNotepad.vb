@@ -93,11 +93,12 @@ Public Class frmNotepad
     End Sub
 
     Private Sub frmNotepad_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
-        ' Portrait width 240 gives a 244-high text area, and any other width gives 164.
+        ' Portrait width 240 gives a 244-high text area, and any other width gives 164. That height is
+        ' also the one the keyboard handler restores.
         If Me.Width = 240 Then
-            If tbxNotepad.Width <> 240 Then tbxNotepad.Size = New Size(Me.Width, 244)
+            If tbxNotepad.Width <> 240 Then tbxNotepad.Size = New Size(Me.Width, 244) : inputPanelHeight = 244
         Else
-            If tbxNotepad.Width <> 320 Then tbxNotepad.Size = New Size(Me.Width, 164)
+            If tbxNotepad.Width <> 320 Then tbxNotepad.Size = New Size(Me.Width, 164) : inputPanelHeight = 164
         End If
     End Sub
 

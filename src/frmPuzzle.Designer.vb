@@ -3,11 +3,14 @@ Partial Class frmPuzzle
 
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
-        Me.inpMain.Enabled = False
-        Me.inpMain.Dispose()
-        Me.inpMain = Nothing
-        If Not (Me.notepadForm Is Nothing) Then
-            Me.notepadForm.Dispose()
+        ' The panel and the notepad are released once, and not from the finalizer.
+        If disposing AndAlso Not (Me.inpMain Is Nothing) Then
+            Me.inpMain.Enabled = False
+            Me.inpMain.Dispose()
+            Me.inpMain = Nothing
+            If Not (Me.notepadForm Is Nothing) Then
+                Me.notepadForm.Dispose()
+            End If
         End If
         MyBase.Dispose(disposing)
     End Sub

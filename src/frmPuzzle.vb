@@ -545,6 +545,9 @@ Public Class frmPuzzle
                 Me.m_puzzle = New FormatTXT(filename)
         End Select
 
+        ' Another crossword type or extension leaves no puzzle to load.
+        If Me.m_puzzle Is Nothing Then Return False
+
         If Me.m_puzzle.Loaded Then
             Me.m_puzzle.ContextMenu = Me.cmuPuzzle
             Me.mnuEditUsePen.Checked = Me.m_puzzle.Pen

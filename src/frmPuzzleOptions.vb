@@ -140,6 +140,7 @@ Public Class frmPuzzleOptions
                 bFirstChange = True
             End If
         End If
+        clrPicker.Dispose()
 
     End Sub
 
@@ -173,6 +174,8 @@ Public Class frmPuzzleOptions
             Me.pnlTab.Size = New Size(Me.Width, Me.Height - 28)
 
             Me.tctrlMain.Size = Me.pnlTab.Size
+            ' The new height is the baseline the input panel handler restores.
+            Me.nPropPosition = Me.tctrlMain.Height
         End If
 
     End Sub

@@ -24,12 +24,15 @@ Public Class DownloadTests
         Dim okAtFirst As Boolean = True
         Ui.Run(Sub() Click(New frmMain, "mnuToolsGetViaEmail"),
                Check(Sub(dialog)
+                         Click(dialog, "cmuEdit")
+                         Click(dialog, "cmuDelete")
                          Press("Add…")(dialog)
                          Press("Add…")(dialog)
                          LinkList(dialog).SelectedIndex = 0
                          Assert.Equal("http://a.example/1.puz", DirectCast(Member(dialog, "tbxURL"), TextBox).Text)
                          Assert.True(DirectCast(Member(dialog, "btnDownload"), Button).Enabled)
                          Click(dialog, "cmuEdit")
+                         Assert.False(DirectCast(Member(dialog, "btnDownload"), Button).Enabled)
                          LinkList(dialog).SelectedIndex = 0
                          Click(dialog, "cmuDelete")
                      End Sub),
@@ -42,11 +45,11 @@ Public Class DownloadTests
                    Assert.Equal("First", DirectCast(Member(edit, "tbxName"), TextBox).Text)
                    Fill("Renamed", "http://a.example/3.puz")(edit)
                End Sub,
-               Press("Yes"), Press("Yes"))
+               Press("Yes"))
         Assert.False(okAtFirst)
         Assert.Equal("Renamed" & vbLf & "http://a.example/3.puz", IO.File.ReadAllText(Links))
         Dim listed() As String = Nothing
-        Ui.Run(Sub() Click(New frmMain, "mnuToolsGetViaEmail"), Check(Sub(dialog) listed = LinkList(dialog).Items.Cast(Of Object).Select(Function(i) i.ToString()).ToArray()), Press("Yes"))
+        Ui.Run(Sub() Click(New frmMain, "mnuToolsGetViaEmail"), Check(Sub(dialog) listed = LinkList(dialog).Items.Cast(Of Object).Select(Function(i) i.ToString()).ToArray()))
         Assert.Equal({"Renamed"}, listed)
     End Sub
 
@@ -88,8 +91,7 @@ Public Class DownloadTests
                      Sub(box)
                          Press("OK")(box)
                          dialog.BeginInvoke(New MethodInvoker(AddressOf dialog.Close))
-                     End Sub,
-                     Press("Yes"))
+                     End Sub)
         Finally
             Environment.CurrentDirectory = current
             serving.Join(5000)

@@ -97,6 +97,9 @@ Public Class PuzzleFileTests
         Assert.False(Open(Puzzles.Xpf(Path.Combine(folder, "bad.xpf"), "C"), form, Press("OK")))
         Assert.Contains("Not a MobileCrossword .XPF puzzle file", Ui.Messages.Last())
         Assert.Equal(4, Ui.Messages.Count)
+        Dim other As String = Path.Combine(folder, "other.xpf")
+        IO.File.WriteAllText(other, IO.File.ReadAllText(Puzzles.Xpf(other)).Replace("standard", "cryptoword"))
+        Assert.False(Open(other, form))
     End Sub
 
     <Fact>

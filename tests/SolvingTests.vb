@@ -83,6 +83,11 @@ Public Class SolvingTests
             form = OpenPets(" C0AA0 T0 O0#   A0 W0 E0 B0")
             Type(form, "c")
             Assert.Equal(1, Selected(form))
+            Type(form, "at")
+            Assert.Equal(ClueState.Completed, PuzzleOf(form).CluesAcross.GetClue(1).ClueState)
+            ClickCell(form, 0)
+            Type(form, "cow")
+            Assert.Equal(ClueState.Completed, PuzzleOf(form).CluesDown.GetClue(1).ClueState)
             form.Dispose()
         Finally
             GameOptions.SkipToNextBlank = True
@@ -180,7 +185,31 @@ Public Class SolvingTests
                         Assert.False(down.Visible)
                         Assert.Equal("D2. Bar bill", ClueShown(f))
                         Assert.Equal(2, Selected(f))
+
+                        ' A narrower list wraps "Milk giver" and keeps D2 chosen; the grid's D1 then moves the highlight.
+                        down.Width = 90
+                        Assert.Equal(2, DirectCast(down, CluesListView).ClueNo)
+                        ClickCell(f, 0)
+                        CallMethod(toolbar, "OnButtonClick", New ToolBarButtonClickEventArgs(toolbar.Buttons(2)))
+                        down.Refresh()
+                        Assert.Equal(1, DirectCast(down, CluesListView).ClueNo)
+                        Assert.Equal(SystemColors.ActiveCaption.ToArgb(), DirectCast(Member(down, "screenBufferImage"), Bitmap).GetPixel(1, 2).ToArgb())
                     End Sub)
+    End Sub
+
+    <Fact>
+    Sub AClueListThatFitsItsHeightExactlyShowsAndSelectsItsLastClue()
+        Dim list As New CluesListView({New Clue(1, "One"), New Clue(2, "Two"), New Clue(3, "Three"), New Clue(4, "Four"), New Clue(5, "Five")})
+        list.Bounds = New Rectangle(0, 0, 200, 100)
+        Dim row As Integer = CInt(Member(list, "yellowHeight"))
+        list.Height = 3 * row
+        For i As Integer = 1 To 3
+            CallMethod(list, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 40, 2 * row + 1, 0))
+        Next
+        Assert.Equal(5, list.ClueNo)
+        list.Height = 5 * row
+        Assert.Equal(SystemColors.ActiveCaption.ToArgb(), DirectCast(Member(list, "screenBufferImage"), Bitmap).GetPixel(1, 4 * row + 2).ToArgb())
+        list.Dispose()
     End Sub
 
     <Fact>

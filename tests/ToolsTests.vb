@@ -7,15 +7,23 @@ Public Class ToolsTests
         Dim file As String = Nothing
         Dim enabled() As Boolean = Nothing
         Dim notes As String = Nothing
-        Shown(OpenPets(file:=file),
+        Dim form As frmPuzzle = OpenPets(file:=file)
+        Dim notepadForm As Form = Nothing
+        Shown(form,
               Sub(f)
                   Click(f, "mnuToolsNotepad")
                   notes = PuzzleOf(f).Notes
               End Sub,
               Check(Sub(notepad)
+                        notepadForm = notepad
                         Dim box As TextBox = DirectCast(Member(notepad, "tbxNotepad"), TextBox)
                         Assert.Equal("Easy", box.Text)
                         Assert.Equal(1024, box.MaxLength)
+                        ' Turning the screen and then the keyboard keeps the text area's new height.
+                        notepad.Width = If(notepad.Width = 240, 320, 240)
+                        Dim height As Integer = box.Height
+                        DirectCast(Member(notepad, "inpMain"), Microsoft.WindowsCE.Forms.InputPanel).Enabled = False
+                        Assert.Equal(height, box.Height)
                         box.Text = "Bring a pencil"
                         Click(notepad, "cmuNotepadSelectAll")
                         CallMethod(Member(notepad, "cmuNotepad"), "OnPopup", EventArgs.Empty)
@@ -24,11 +32,14 @@ Public Class ToolsTests
                     End Sub))
         Assert.Equal({False, True, True, True, True}, enabled)
         Assert.Equal("Bring a pencil", notes)
+        notepadForm.Dispose()
+        form.Dispose()
     End Sub
 
     <Fact>
     Sub PuzzleOptionsChangeTheOptionsAndRedrawTheGrid()
         Dim file As String = Nothing
+        Dim penBox As Control = Nothing
         Try
             Shown(OpenPets(file:=file),
                   Sub(f)
@@ -43,7 +54,8 @@ Public Class ToolsTests
                             Assert.True(DirectCast(Member(options, "rbTop"), RadioButton).Checked)
                             DirectCast(Member(options, "ckbJumpToNextBlank"), CheckBox).Checked = False
                             DirectCast(Member(options, "rbBottom"), RadioButton).Checked = True
-                            CallMethod(Member(options, "clbPenColor"), "OnClick", EventArgs.Empty)
+                            penBox = DirectCast(Member(options, "clbPenColor"), Control)
+                            CallMethod(penBox, "OnClick", EventArgs.Empty)
                         End Sub),
                   Sub(colours)
                       DirectCast(Member(Member(colours, "owner"), "selectedColorPanel"), Panel).BackColor = Color.Red
@@ -51,6 +63,7 @@ Public Class ToolsTests
                   End Sub)
             Assert.False(GameOptions.SkipToNextBlank)
             Assert.Equal(Color.Red.ToArgb(), GameOptions.PenColor.ToArgb())
+            Assert.True(penBox.IsDisposed)
         Finally
             GameOptions.SkipToNextBlank = True
             GameOptions.ClueboxAlignTop = True
@@ -65,10 +78,10 @@ Public Class ToolsTests
         options.DisplayInListView = 2
         options.PencilColor = Color.Red
         options.ClueboxAlignTop = False
-        options.LastPuzzle = "last.xpf"
+        options.LastPuzzle = "Q&A ""1"" <2>.xpf"
         options.Write()
         Dim read As New Options()
-        Assert.Equal({"50", "2", Color.Red.ToArgb().ToString(), "False", "last.xpf"}, {CStr(read.Zoom), CStr(read.DisplayInListView), CStr(read.PencilColor.ToArgb()), CStr(read.ClueboxAlignTop), read.LastPuzzle})
+        Assert.Equal({"50", "2", Color.Red.ToArgb().ToString(), "False", "Q&A ""1"" <2>.xpf"}, {CStr(read.Zoom), CStr(read.DisplayInListView), CStr(read.PencilColor.ToArgb()), CStr(read.ClueboxAlignTop), read.LastPuzzle})
         GameOptions.Write()
     End Sub
 
