@@ -62,8 +62,11 @@ Public NotInheritable Class CluesListView
         'Dispose the bitmap
         FontUnfinishedClue.Dispose()
         FontFinishedClue.Dispose()
-        screenBufferImage.Dispose()
-        screenBufferGraphics.Dispose()
+        ' The buffer exists only once the control has been resized.
+        If Not screenBufferImage Is Nothing Then
+            screenBufferImage.Dispose()
+            screenBufferGraphics.Dispose()
+        End If
         MyBase.Dispose(disposing)
     End Sub
 

@@ -70,8 +70,11 @@ Public Class frmAbout
 
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
         inpMain.Enabled = False
-        ' Load creates a new bitmap each time the form opens, so it is released here.
+        ' Load creates a new bitmap and two link fonts each time the form opens, so they are
+        ' released here.
         pbxIcon.Image.Dispose()
+        lblWebsitelink.Font.Dispose()
+        lblEmailLink.Font.Dispose()
     End Sub
 
     Private Sub frmAbout_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize

@@ -570,7 +570,9 @@ Public Class frmPuzzle
 
             ' The box height is three lines of Tahoma 8 text plus 2 pixels. If "M" measures 13
             ' pixels high, the clue box is 13 * 3 + 2 = 41.
-            locSize = Me.CreateGraphics.MeasureString("M", internalFont)
+            Dim g As Graphics = Me.CreateGraphics
+            locSize = g.MeasureString("M", internalFont)
+            g.Dispose()
             textSize = locSize.ToSize
             clueBoxHeight = (textSize.Height * 3) + 2
 
