@@ -23,7 +23,7 @@ Public Class ClueBox
     Dim fontHash As New System.Collections.Hashtable
     Dim linePen As New Pen(Color.Black)
     Dim fontName As String
-    Dim seperateNumberValue As Boolean = True
+    Dim separateNumberValue As Boolean = True
 
     Public Sub New(ByVal fontName As String)
         MyBase.new()
@@ -37,9 +37,9 @@ Public Class ClueBox
         Me.Font = New Font(Me.fontName, MIN_FONT_SIZE, FontStyle.Regular)
     End Sub
 
-    Public WriteOnly Property SeperateNumber() As Boolean
+    Public WriteOnly Property SeparateNumber() As Boolean
         Set(ByVal Value As Boolean)
-            Me.seperateNumberValue = Value
+            Me.separateNumberValue = Value
         End Set
     End Property
 
@@ -83,7 +83,7 @@ Public Class ClueBox
 
         Dim textBrush As New SolidBrush(Color.DarkRed)
         Dim first As Boolean = False
-        If Me.seperateNumberValue Then
+        If Me.separateNumberValue Then
             For i As Integer = 0 To Me.lines.Length - 1
                 If i = 0 Then
                     ' The number sits beside the first line only. Every text line starts at
@@ -117,7 +117,7 @@ Public Class ClueBox
             Me.Font.Dispose()
             ' A fresh copy is made so that disposing Me.Font never disposes the cached entry.
             Me.Font = New Font(cachedFont.Name, cachedFont.Size, cachedFont.Style)
-            If Me.seperateNumberValue Then
+            If Me.separateNumberValue Then
                 ' A 6 px gap follows the number. With Width 240 and a number 14 px wide,
                 ' numberWidth is 20 and the wrap width is 218.
                 Me.numberWidth = Me.displayGraphics.MeasureString(number, Me.Font).ToSize.Width + 6
@@ -140,7 +140,7 @@ Public Class ClueBox
             ' The width is set inside the loop, because numberWidth changes with the font.
             sl = New Mobile_Crossword.SplitLines(Me.CreateGraphics, 0)
 
-            If Me.seperateNumberValue Then
+            If Me.separateNumberValue Then
                 While True
                     sl.Font = New Font(Me.fontName, currentSize, currentStyle)
                     lineSize = Me.displayGraphics.MeasureString(number, sl.Font).ToSize

@@ -99,7 +99,7 @@ Public NotInheritable Class CluesListView
     ''' startRow is relative to itemTopIndex. For example, with a row height of 16, row 3 is drawn
     ''' at y = 1 + 3*16 = 49.
     ''' </summary>
-    Private Sub ReDrawLines(ByVal startRow As Integer, ByVal NumberOfRowsToBeRedrawn As Integer, ByVal isEnsureVisibleCaled As Boolean)
+    Private Sub ReDrawLines(ByVal startRow As Integer, ByVal NumberOfRowsToBeRedrawn As Integer, ByVal isEnsureVisibleCalled As Boolean)
         ' This routine is called to redraw or draw the next screen. The task is to redraw starting at Row #startRow during next numbersOfRowToPaint rows.
         ' The value startRow is relative to the offset. If not a separate variable would have been used.
         ' thus startAt = 4 and offset = 4 means real row is 8 when the complete screen is filled
@@ -301,7 +301,7 @@ Public NotInheritable Class CluesListView
                     ' must calculate the length of the just deSed clue
                     Dim clueItem As ItemClues = CType(Me.itemArray(x), ItemClues)
                     Dim oldClueNo As Integer = Math.Abs(clueItem.ClueNo)
-                    Dim len As Integer = GetNumerOfLine(x, oldClueNo)
+                    Dim len As Integer = GetNumberOfLines(x, oldClueNo)
                     ReDrawLines(x - Me.itemTopIndex, len, False)
 
 
@@ -311,7 +311,7 @@ Public NotInheritable Class CluesListView
                     If (Me.itemSedIndex < Me.itemTopIndex) Then
                         Dim cid As ItemClues = CType(Me.itemArray(Me.itemSedIndex), ItemClues)
                         Dim cno As Integer = Math.Abs(cid.ClueNo)
-                        Dim new_clue_length As Integer = GetNumerOfLine(Me.itemSedIndex, cno)  ' nnumber of line comprise this clue, including the first
+                        Dim new_clue_length As Integer = GetNumberOfLines(Me.itemSedIndex, cno)  ' nnumber of line comprise this clue, including the first
 
                         ' in this test , we need to make the new clue visible on the screen
 
@@ -341,7 +341,7 @@ Public NotInheritable Class CluesListView
                         Else
                             Dim cid As ItemClues = CType(Me.itemArray(Me.itemSedIndex), ItemClues)
                             Dim cno As Integer = Math.Abs(cid.ClueNo)
-                            len = GetNumerOfLine(Me.itemSedIndex, cno)  ' nnumber of line comprise this clue, including the first
+                            len = GetNumberOfLines(Me.itemSedIndex, cno)  ' nnumber of line comprise this clue, including the first
                             '  b)  the clue already is on-screen but the clue will be overlapped with the bottom line
                             If (Me.itemSedIndex + len >= Me.itemTopIndex + maxLineOnOneScreen) Then
                                 ' we need to scroll down , the same method as case (a)
@@ -364,7 +364,7 @@ Public NotInheritable Class CluesListView
     ' This function is used to find in the array from the specific index of the
     ' array to find in the array the number of line which title is belong to the 
     ' this on this case the clue number
-    Private Function GetNumerOfLine(ByVal index As Integer, ByVal clueNumber As Integer) As Integer
+    Private Function GetNumberOfLines(ByVal index As Integer, ByVal clueNumber As Integer) As Integer
         ' We ASSUME THE FIRST CLUE, i.e. ARRAY[index] IS OF CLUENO
         ' SO WE START AT NO OF LINE =1
         Dim len As Integer = 1
@@ -394,7 +394,7 @@ Public NotInheritable Class CluesListView
 
         ' Determine the number of line need to invert
         Dim cid As ItemClues = CType(Me.itemArray(tmp_itemIndex), ItemClues)
-        Dim current_length As Integer = GetNumerOfLine(tmp_itemIndex, Math.Abs(cid.ClueNo))
+        Dim current_length As Integer = GetNumberOfLines(tmp_itemIndex, Math.Abs(cid.ClueNo))
 
         ' When the clue reaches the bottom row, scroll so it ends one row above it. For example,
         ' index 12, 2 lines and 8 rows give a top of 7.

@@ -217,20 +217,20 @@ Public Class FormatTXT
                             ' There is one clue per line, and blank lines are skipped. The nth
                             ' non-blank line takes the nth across start number, so the grid must
                             ' come first.
-                            Dim accross As String = xmlread.ReadString()
+                            Dim across As String = xmlread.ReadString()
                             ' =====================Strip all format chars=====================
-                            accross = accross.Trim
-                            accross = accross.Replace(Chr(13), "")
-                            Dim tarray() As String = accross.Split(Chr(10))
+                            across = across.Trim
+                            across = across.Replace(Chr(13), "")
+                            Dim tarray() As String = across.Split(Chr(10))
                             ' =====================Strip all format chars=====================
 
                             iscurClue = 0
-                            For Each accross In tarray
+                            For Each across In tarray
                                 ' =====================Strip all format chars=====================
-                                accross = accross.Trim
+                                across = across.Trim
                                 ' =====================Strip all format chars=====================
-                                If accross.Length > 0 Then
-                                    aCluesList.Add(New Clue(CInt(aBlacks.Item(iscurClue)), accross))
+                                If across.Length > 0 Then
+                                    aCluesList.Add(New Clue(CInt(aBlacks.Item(iscurClue)), across))
                                     iscurClue += 1
                                 End If
                             Next

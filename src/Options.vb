@@ -22,7 +22,7 @@ Public Class Options
     Private deleteAfterConversion_v As Boolean
     Private curLetterHighlight_v As Color
     Private curWordHighlight_v As Color
-    Private CurrentWordHightlightDark_v As Color
+    Private CurrentWordHighlightDark_v As Color
     Private penColor_v As Color
     Private pencilColor_v As Color
     Private numbersColor_v As Color
@@ -41,7 +41,7 @@ Public Class Options
         ' -------------------------------------------------------------------------------->
 
         ' Define the default .config file settings
-        CurrentWordHightlightDark_v = Color.YellowGreen
+        CurrentWordHighlightDark_v = Color.YellowGreen
 
         ' Read in settings
         Dim readOk As Boolean
@@ -69,7 +69,7 @@ Public Class Options
 
             curLetterHighlight_v = Color.LightPink
             curWordHighlight_v = Color.Yellow
-            CurrentWordHightlightDark_v = Color.YellowGreen
+            CurrentWordHighlightDark_v = Color.YellowGreen
             penColor_v = Color.Black
             pencilColor_v = Color.Gray
             numbersColor_v = Color.Purple
@@ -297,12 +297,12 @@ Public Class Options
     ''' <summary>
     ''' This value is never written to the file, so a change lasts only until the next start.
     ''' </summary>
-    Public Property CurrentWordHightlightDark() As Color
+    Public Property CurrentWordHighlightDark() As Color
         Get
-            Return CurrentWordHightlightDark_v
+            Return CurrentWordHighlightDark_v
         End Get
         Set(ByVal Value As Color)
-            CurrentWordHightlightDark_v = Value
+            CurrentWordHighlightDark_v = Value
         End Set
     End Property
 

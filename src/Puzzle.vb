@@ -105,7 +105,7 @@ Public MustInherit Class Puzzle
 #End Region
 
 #Region "Events"
-    Public Event RefreshCLueListView(ByVal directionAcross As Boolean)
+    Public Event RefreshClueListView(ByVal directionAcross As Boolean)
     Public Event OnCompleted()
     Public Event Close()
     Public Event NewClue(ByVal clueNo As Integer, ByVal across As Boolean)
@@ -802,7 +802,7 @@ Public MustInherit Class Puzzle
                     If _cells(cellNo).BackColor.ToArgb = Color.White.ToArgb Then
                         _cells(cellNo).BackColor = Common.GameOptions.CurrentWordHighlight
                     Else
-                        _cells(cellNo).BackColor = Common.GameOptions.CurrentWordHightlightDark
+                        _cells(cellNo).BackColor = Common.GameOptions.CurrentWordHighlightDark
                     End If
                 End If
 
@@ -823,7 +823,7 @@ Public MustInherit Class Puzzle
                     If o.ToArgb = Color.White.ToArgb Then
                         _cells(cellNo).BackColor = Common.GameOptions.CurrentWordHighlight
                     Else
-                        _cells(cellNo).BackColor = Common.GameOptions.CurrentWordHightlightDark
+                        _cells(cellNo).BackColor = Common.GameOptions.CurrentWordHighlightDark
                     End If
                 End If
 
@@ -1430,7 +1430,7 @@ Public MustInherit Class Puzzle
     End Function
 
     ''' <summary>
-    ''' Sets the clue state of the word through cellNo in one direction. RefreshCLueListView is
+    ''' Sets the clue state of the word through cellNo in one direction. RefreshClueListView is
     ''' raised only when that state changes. Cells with no word in that direction return at once.
     ''' </summary>
     Protected Sub CheckIfClueIsCompleted(ByVal cellNo As Int32, ByVal directionAcross As Boolean)
@@ -1448,7 +1448,7 @@ Public MustInherit Class Puzzle
                 If _cells(cellNo).Letter = " "c OrElse _cells(cellNo).CellState = Common.CellState.Wrong Then
                     If Me._cluesAcross.GetClue(clueIndex).ClueState <> Common.ClueState.Uncompleted Then
                         Me._cluesAcross.GetClue(clueIndex).ClueState = Common.ClueState.Uncompleted
-                        RaiseEvent RefreshCLueListView(True)
+                        RaiseEvent RefreshClueListView(True)
                     End If
 
                     Exit While
@@ -1467,7 +1467,7 @@ Public MustInherit Class Puzzle
                         ' set clue as completed
                         Me._cluesAcross.GetClue(clueIndex).ClueState = Common.ClueState.Completed
 
-                        RaiseEvent RefreshCLueListView(True)
+                        RaiseEvent RefreshClueListView(True)
                     Else
                         Exit While
                     End If
@@ -1483,7 +1483,7 @@ Public MustInherit Class Puzzle
                 If _cells(cellNo).Letter = " "c OrElse _cells(cellNo).CellState = Common.CellState.Wrong Then
                     If Me._cluesDown.GetClue(clueIndex).ClueState <> Common.ClueState.Uncompleted Then
                         Me._cluesDown.GetClue(clueIndex).ClueState = Common.ClueState.Uncompleted
-                        RaiseEvent RefreshCLueListView(False)
+                        RaiseEvent RefreshClueListView(False)
                     End If
 
                     Exit While
@@ -1501,7 +1501,7 @@ Public MustInherit Class Puzzle
                     If Me._cluesDown.GetClue(clueIndex).ClueState <> Common.ClueState.Completed Then
                         ' set clue as completed
                         Me._cluesDown.GetClue(clueIndex).ClueState = Common.ClueState.Completed
-                        RaiseEvent RefreshCLueListView(False)
+                        RaiseEvent RefreshClueListView(False)
                     End If
 
                     Exit While
@@ -2019,8 +2019,8 @@ Public MustInherit Class Puzzle
             c.ClueState = Common.ClueState.Uncompleted
         Next
 
-        RaiseEvent RefreshCLueListView(True)
-        RaiseEvent RefreshCLueListView(False)
+        RaiseEvent RefreshClueListView(True)
+        RaiseEvent RefreshClueListView(False)
 
         ' Counters return to an unsolved grid: every blank cell empty, nothing correct, checked or
         ' revealed.
@@ -2172,8 +2172,8 @@ Public MustInherit Class Puzzle
 
         Me.Invalidate()
 
-        RaiseEvent RefreshCLueListView(True)
-        RaiseEvent RefreshCLueListView(False)
+        RaiseEvent RefreshClueListView(True)
+        RaiseEvent RefreshClueListView(False)
     End Sub
 
     ''' <summary>
@@ -2201,8 +2201,8 @@ Public MustInherit Class Puzzle
 
         Me.CheckIfClueIsCompleted(Me.SelectedCell, Not removeAcross)
 
-        RaiseEvent RefreshCLueListView(True)
-        RaiseEvent RefreshCLueListView(False)
+        RaiseEvent RefreshClueListView(True)
+        RaiseEvent RefreshClueListView(False)
         Invalidate()
 
         Me.CheckIfCompleted()
@@ -2430,7 +2430,7 @@ Public MustInherit Class Puzzle
 
             If _cluesAcross.GetClue(Me.HighlightClueNo).ClueState <> Common.ClueState.Completed Then
                 _cluesAcross.GetClue(Me.HighlightClueNo).ClueState = Common.ClueState.Completed
-                RaiseEvent RefreshCLueListView(True)
+                RaiseEvent RefreshClueListView(True)
             End If
         Else
             Do
@@ -2443,7 +2443,7 @@ Public MustInherit Class Puzzle
             Loop While i < _cells.Length AndAlso _cells(i).CellType > 1
             If _cluesDown.GetClue(Me.HighlightClueNo).ClueState <> Common.ClueState.Completed Then
                 _cluesDown.GetClue(Me.HighlightClueNo).ClueState = Common.ClueState.Completed
-                RaiseEvent RefreshCLueListView(False)
+                RaiseEvent RefreshClueListView(False)
             End If
         End If
 
@@ -2525,8 +2525,8 @@ Public MustInherit Class Puzzle
             ' Final check to see if puzzle is solved
             Me.CheckIfCompleted()
 
-            RaiseEvent RefreshCLueListView(True)
-            RaiseEvent RefreshCLueListView(False)
+            RaiseEvent RefreshClueListView(True)
+            RaiseEvent RefreshClueListView(False)
         End If
     End Sub
 

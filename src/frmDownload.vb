@@ -181,7 +181,7 @@ Partial Public Class frmDownload
     Private Overloads Function DoDownload() As Boolean
         Me.btnDownload.Enabled = False
         ' Download always returns False, so this dialog stays open; the file is saved later in
-        ' HandleRepsonse. Download stays disabled until the response arrives, and OnClosing reads
+        ' HandleResponse. Download stays disabled until the response arrives, and OnClosing reads
         ' a disabled Download with a link chosen as a download in progress.
         Dim uri As New Uri(CType(Me.lbxPuzzleLinks.SelectedItem, LinkItem).URL)
         Dim webRequest As HttpWebRequest = _
@@ -190,7 +190,7 @@ Partial Public Class frmDownload
 
         Cursor.Current = Cursors.WaitCursor
 
-        Dim result As IAsyncResult = webRequest.BeginGetResponse(AddressOf HandleRepsonse, webRequest)
+        Dim result As IAsyncResult = webRequest.BeginGetResponse(AddressOf HandleResponse, webRequest)
 
         Return False
 
@@ -199,7 +199,7 @@ Partial Public Class frmDownload
     ''' <summary>
     ''' Runs on a worker thread when the response arrives, so UI work has to go through Me.Invoke.
     ''' </summary>
-    Private Overloads Sub HandleRepsonse(ByVal result As IAsyncResult)
+    Private Overloads Sub HandleResponse(ByVal result As IAsyncResult)
         'me.invoke a eventhandler delegate to restore the previous cursor and the Download button
         Me.Invoke(New EventHandler(AddressOf RestoreCursor))
 
