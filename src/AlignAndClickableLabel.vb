@@ -17,16 +17,16 @@ Public Class AlignAndClickableLabel
         Dim textBrush As New SolidBrush(Me.ForeColor)
         ' The whole buffer is refilled so that longer earlier text leaves no trace.
         g.FillRectangle(backBrush, Me.ClientRectangle)
-        Dim textRect As Size = g.MeasureString(Me.Text, Me.Font).ToSize
+        Dim textSize As Size = g.MeasureString(Me.Text, Me.Font).ToSize
         If Me.TextAlign = HorizontalAlignment.Right Then
             ' Right alignment keeps a 2 px margin. The text is centred vertically: Height 20 and
             ' text height 14 give y 3.
-            g.DrawString(Me.Text, Me.Font, textBrush, Me.Width - textRect.Width - 2, (Me.Height - textRect.Height) / 2)
+            g.DrawString(Me.Text, Me.Font, textBrush, Me.Width - textSize.Width - 2, (Me.Height - textSize.Height) / 2)
         ElseIf Me.TextAlign = HorizontalAlignment.Left Then
-            g.DrawString(Me.Text, Me.Font, textBrush, 1, (Me.Height - textRect.Height) / 2)
+            g.DrawString(Me.Text, Me.Font, textBrush, 1, (Me.Height - textSize.Height) / 2)
         Else
             ' Width 100 and text width 40 give x 30.
-            g.DrawString(Me.Text, Me.Font, textBrush, (Me.Width - textRect.Width) / 2, (Me.Height - textRect.Height) / 2)
+            g.DrawString(Me.Text, Me.Font, textBrush, (Me.Width - textSize.Width) / 2, (Me.Height - textSize.Height) / 2)
         End If
 
         backBrush.Dispose()

@@ -4,11 +4,11 @@
 ''' </summary>
 Public Class Clues
 
-    Private needViewClues As Clue()
+    Private clueList As Clue()
 
 
     Friend Sub New(ByVal clueList As Clue())
-        Me.needViewClues = clueList
+        Me.clueList = clueList
     End Sub
 
     ''' <summary>
@@ -17,12 +17,12 @@ Public Class Clues
     Friend Function GetClue(ByVal clueNo As Integer) As Clue
         Dim iMid, ubound, lbound As Integer
         lbound = 0
-        ubound = needViewClues.Length - 1
+        ubound = clueList.Length - 1
         While (True)
             iMid = (lbound + ubound) \ 2
-            If needViewClues(iMid).ClueNo = clueNo Then
-                Return needViewClues(iMid)
-            ElseIf needViewClues(iMid).ClueNo > clueNo Then
+            If clueList(iMid).ClueNo = clueNo Then
+                Return clueList(iMid)
+            ElseIf clueList(iMid).ClueNo > clueNo Then
                 ubound = iMid - 1
             Else
                 lbound = iMid + 1
@@ -35,16 +35,16 @@ Public Class Clues
     Friend Function NextClueNo(ByVal clueNo As Integer) As Integer
         Dim iMid, ubound, lbound As Integer
         lbound = 0
-        ubound = needViewClues.Length - 1
+        ubound = clueList.Length - 1
         While (True)
             iMid = (lbound + ubound) \ 2
-            If needViewClues(iMid).ClueNo = clueNo Then
-                If (iMid + 1) < needViewClues.Length Then
-                    Return needViewClues(iMid + 1).ClueNo
+            If clueList(iMid).ClueNo = clueNo Then
+                If (iMid + 1) < clueList.Length Then
+                    Return clueList(iMid + 1).ClueNo
                 Else
-                    Return needViewClues(0).ClueNo
+                    Return clueList(0).ClueNo
                 End If
-            ElseIf needViewClues(iMid).ClueNo > clueNo Then
+            ElseIf clueList(iMid).ClueNo > clueNo Then
                 ubound = iMid - 1
             Else
                 lbound = iMid + 1
@@ -58,16 +58,16 @@ Public Class Clues
     Friend Function PreviousClueNo(ByVal clueNo As Integer) As Integer
         Dim iMid, ubound, lbound As Integer
         lbound = 0
-        ubound = needViewClues.Length - 1
+        ubound = clueList.Length - 1
         While (True)
             iMid = (lbound + ubound) \ 2
-            If needViewClues(iMid).ClueNo = clueNo Then
+            If clueList(iMid).ClueNo = clueNo Then
                 If iMid > 0 Then
-                    Return needViewClues(iMid - 1).ClueNo
+                    Return clueList(iMid - 1).ClueNo
                 Else
-                    Return needViewClues((needViewClues.Length - 1)).ClueNo
+                    Return clueList((clueList.Length - 1)).ClueNo
                 End If
-            ElseIf needViewClues(iMid).ClueNo > clueNo Then
+            ElseIf clueList(iMid).ClueNo > clueNo Then
                 ubound = iMid - 1
             Else
                 lbound = iMid + 1
@@ -79,7 +79,7 @@ Public Class Clues
     ''' Returns the internal array itself, so changes made through it affect this list.
     ''' </summary>
     Friend Function GetAllClues() As Clue()
-        Return Me.needViewClues
+        Return Me.clueList
     End Function
 
 End Class

@@ -32,7 +32,7 @@ Public NotInheritable Class CluesListView
     ''' <summary>
     ''' -1 means nothing is selected. Otherwise this is the index of the selected clue's first line.
     ''' </summary>
-    Private itemSedIndex As Integer = -1
+    Private itemSelectedIndex As Integer = -1
     Private WithEvents vsb As VScrollBar
 
     Friend Sub New(ByVal clueList As Clue(), Optional ByVal clueFont As Font = Nothing)
@@ -82,7 +82,7 @@ Public NotInheritable Class CluesListView
     ''' <summary>
     ''' Row height in pixels: the height of "M" plus textBottomPady.
     ''' </summary>
-    Private yellowHeight As Integer
+    Private rowHeight As Integer
     ''' <summary>
     ''' Includes a partially visible last row.
     ''' </summary>
@@ -93,7 +93,7 @@ Public NotInheritable Class CluesListView
     ''' <summary>
     ''' Rebuilt on every width change together with itemArray.
     ''' </summary>
-    Private needsClueNoPositions As System.Collections.Hashtable = New System.Collections.Hashtable  'toget clue index from clue no
+    Private clueNoPositions As System.Collections.Hashtable = New System.Collections.Hashtable  'toget clue index from clue no
 
     ''' <summary>
     ''' startRow is relative to itemTopIndex. For example, with a row height of 16, row 3 is drawn
@@ -104,13 +104,13 @@ Public NotInheritable Class CluesListView
         ' The value startRow is relative to the offset. If not a separate variable would have been used.
         ' thus startAt = 4 and offset = 4 means real row is 8 when the complete screen is filled
         If Me.itemArray.Count = 0 Then Return
-        Dim nRow As Integer = 1 + startRow * yellowHeight
+        Dim nRow As Integer = 1 + startRow * rowHeight
 
         ' Create a Brush object 
         Dim blankBrush As New SolidBrush(Color.White)
 
         ' Clear the rectangle area where the lines will be redraw
-        Me.screenBufferGraphics.FillRectangle(blankBrush, 0, nRow, Me.Width - vsb.Width, NumberOfRowsToBeRedrawn * Me.yellowHeight)
+        Me.screenBufferGraphics.FillRectangle(blankBrush, 0, nRow, Me.Width - vsb.Width, NumberOfRowsToBeRedrawn * Me.rowHeight)
         blankBrush.Dispose()
         ' Create another Brush object
         Dim textBrush As New SolidBrush(Color.Black)
@@ -121,10 +121,10 @@ Public NotInheritable Class CluesListView
 
         Dim current_clueNo As Integer
         ' -1 never equals an absolute clue number, so no line is highlighted.
-        If Me.itemSedIndex = -1 Then
+        If Me.itemSelectedIndex = -1 Then
             current_clueNo = -1
         Else
-            current_clueNo = CType(itemArray(itemSedIndex), ItemClues).ClueNo
+            current_clueNo = CType(itemArray(itemSelectedIndex), ItemClues).ClueNo
         End If
         ' No more rows are drawn than there are items from startRow on.
         If itemArray.Count - startRow < NumberOfRowsToBeRedrawn Then NumberOfRowsToBeRedrawn = itemArray.Count - startRow
@@ -138,7 +138,7 @@ Public NotInheritable Class CluesListView
                 Dim selectBrush As New SolidBrush(SystemColors.ActiveCaption)
                 ' highlight the selected clue
 
-                Me.screenBufferGraphics.FillRectangle(selectBrush, 0, nRow, Me.Width - vsb.Width, Me.yellowHeight)
+                Me.screenBufferGraphics.FillRectangle(selectBrush, 0, nRow, Me.Width - vsb.Width, Me.rowHeight)
                 selectBrush.Dispose()
 
                 textBrush.Dispose()
@@ -164,7 +164,7 @@ Public NotInheritable Class CluesListView
                 Me.screenBufferGraphics.DrawString(clueItem.Text, Me.FontUnfinishedClue, textBrush, Me.TextLeftPosition, nRow)
             End If
 
-            nRow += Me.yellowHeight
+            nRow += Me.rowHeight
             startRow += 1
             NumberOfRowsToBeRedrawn -= 1
             If NumberOfRowsToBeRedrawn = 0 Then Exit While
@@ -197,15 +197,15 @@ Public NotInheritable Class CluesListView
         ' rows are redrawn because the previously partial row is now fully visible.
         If (Me.vsb.Value = Me.itemTopIndex + 1) Then
             Me.screenBufferGraphics.DrawImage(Me.screenBufferImage, _
-                              New Rectangle(0, 0, Me.screenBufferImage.Width, Me.Height - Me.yellowHeight), _
-                              New Rectangle(0, Me.yellowHeight, Me.screenBufferImage.Width, Me.Height - Me.yellowHeight), GraphicsUnit.Pixel)
+                              New Rectangle(0, 0, Me.screenBufferImage.Width, Me.Height - Me.rowHeight), _
+                              New Rectangle(0, Me.rowHeight, Me.screenBufferImage.Width, Me.Height - Me.rowHeight), GraphicsUnit.Pixel)
             Me.itemTopIndex = Me.vsb.Value
             Me.ReDrawLines(Me.maxLineOnOneScreen - 2, 1, False)
             Me.ReDrawLines(Me.maxLineOnOneScreen - 1, 1, False)
         ElseIf (Me.vsb.Value = Me.itemTopIndex + 1) Then
             Me.screenBufferGraphics.DrawImage(Me.screenBufferImage, _
-                                              New Rectangle(0, Me.yellowHeight, Me.screenBufferImage.Width, Me.Height - Me.yellowHeight), _
-                                              New Rectangle(0, 0, Me.screenBufferImage.Width, Me.Height - Me.yellowHeight), GraphicsUnit.Pixel)
+                                              New Rectangle(0, Me.rowHeight, Me.screenBufferImage.Width, Me.Height - Me.rowHeight), _
+                                              New Rectangle(0, 0, Me.screenBufferImage.Width, Me.Height - Me.rowHeight), GraphicsUnit.Pixel)
             Me.itemTopIndex = Me.vsb.Value
             Me.ReDrawLines(0, 1, False)
         Else
@@ -219,7 +219,7 @@ Public NotInheritable Class CluesListView
     Private Sub clueView_MouseDown(ByVal sender As System.Object, ByVal e As _
             System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
 
-        Dim number_of_items As Integer = Me.Height \ Me.yellowHeight
+        Dim number_of_items As Integer = Me.Height \ Me.rowHeight
         If number_of_items + Me.itemTopIndex > Me.itemArray.Count Then
             Exit Sub
         End If
@@ -236,8 +236,8 @@ Public NotInheritable Class CluesListView
     ''' Only the selection moves here. Up and Down skip continuation lines.
     ''' </summary>
     Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
-        ' In this event, we can only change the value of itemSedIndex only
-        Dim tmp_itemNo As Integer = Me.itemSedIndex
+        ' In this event, we can only change the value of itemSelectedIndex only
+        Dim tmp_itemNo As Integer = Me.itemSelectedIndex
         Select Case e.KeyCode
             Case Keys.Q
                 If e.Control Then
@@ -246,8 +246,8 @@ Public NotInheritable Class CluesListView
                 End If
 
             Case Keys.Enter, Keys.Return
-                If Me.itemSedIndex >= 0 Then
-                    RaiseEvent ClueClicked(CType(Me.itemArray(Me.itemSedIndex), ItemClues).ClueIndex)
+                If Me.itemSelectedIndex >= 0 Then
+                    RaiseEvent ClueClicked(CType(Me.itemArray(Me.itemSelectedIndex), ItemClues).ClueIndex)
                 Else
                     MsgBox("Select a clue first.", MsgBoxStyle.Exclamation)
                 End If
@@ -257,8 +257,8 @@ Public NotInheritable Class CluesListView
                     Case Keys.Up
                         ' With nothing selected, the first Up or Down selects item 0, which is the
                         ' first clue's first line.
-                        If Me.itemSedIndex = -1 Then
-                            Me.itemSedIndex = 0
+                        If Me.itemSelectedIndex = -1 Then
+                            Me.itemSelectedIndex = 0
                             Me.EnsureVisible()
                             Me.RefreshLines()
                             MyBase.Invalidate()
@@ -275,8 +275,8 @@ Public NotInheritable Class CluesListView
                         End If
 
                     Case Keys.Down
-                        If Me.itemSedIndex = -1 Then
-                            Me.itemSedIndex = 0
+                        If Me.itemSelectedIndex = -1 Then
+                            Me.itemSelectedIndex = 0
                             Me.EnsureVisible()
                             Me.RefreshLines()
                             MyBase.Invalidate()
@@ -295,37 +295,37 @@ Public NotInheritable Class CluesListView
                 End Select
                 ' -1 leaves the selection and the view unchanged.
                 If tmp_itemNo > -1 Then
-                    Dim x As Integer = Me.itemSedIndex
-                    Me.itemSedIndex = tmp_itemNo
+                    Dim x As Integer = Me.itemSelectedIndex
+                    Me.itemSelectedIndex = tmp_itemNo
 
-                    ' must calculate the length of the just deSed clue
+                    ' must calculate the length of the just deselected clue
                     Dim clueItem As ItemClues = CType(Me.itemArray(x), ItemClues)
                     Dim oldClueNo As Integer = Math.Abs(clueItem.ClueNo)
                     Dim len As Integer = GetNumberOfLines(x, oldClueNo)
                     ReDrawLines(x - Me.itemTopIndex, len, False)
 
 
-                    ' whether the just Sed clue is off-screen or on-screen , we need to make the new clue visible on the screen
+                    ' whether the just selected clue is off-screen or on-screen , we need to make the new clue visible on the screen
 
                     ' case 1: new clue is above the screen
-                    If (Me.itemSedIndex < Me.itemTopIndex) Then
-                        Dim cid As ItemClues = CType(Me.itemArray(Me.itemSedIndex), ItemClues)
+                    If (Me.itemSelectedIndex < Me.itemTopIndex) Then
+                        Dim cid As ItemClues = CType(Me.itemArray(Me.itemSelectedIndex), ItemClues)
                         Dim cno As Integer = Math.Abs(cid.ClueNo)
-                        Dim new_clue_length As Integer = GetNumberOfLines(Me.itemSedIndex, cno)  ' nnumber of line comprise this clue, including the first
+                        Dim new_clue_length As Integer = GetNumberOfLines(Me.itemSelectedIndex, cno)  ' nnumber of line comprise this clue, including the first
 
                         ' in this test , we need to make the new clue visible on the screen
 
-                        Me.itemTopIndex = Me.itemSedIndex - Me.maxLineOnOneScreen + new_clue_length + 1
+                        Me.itemTopIndex = Me.itemSelectedIndex - Me.maxLineOnOneScreen + new_clue_length + 1
                         If Me.itemTopIndex < 0 Then Me.itemTopIndex = 0
 
                         ' need to redraw to the screen
                         ReDrawLines(0, maxLineOnOneScreen, False)
                     Else
-                        ' case 2: the newly Sed clue is below the screen
+                        ' case 2: the newly selected clue is below the screen
                         ' Two sub-case:
 
                         ' generic case: a) the newly clicked clue goes below the screen
-                        If (Me.itemSedIndex + len > Me.itemTopIndex + maxLineOnOneScreen) Then
+                        If (Me.itemSelectedIndex + len > Me.itemTopIndex + maxLineOnOneScreen) Then
                             ' we need to scroll down the screen and show the clue on the bottom of the screen
                             ' then scroll down the screen
 
@@ -339,18 +339,18 @@ Public NotInheritable Class CluesListView
                             ReDrawLines(0, maxLineOnOneScreen, False)
 
                         Else
-                            Dim cid As ItemClues = CType(Me.itemArray(Me.itemSedIndex), ItemClues)
+                            Dim cid As ItemClues = CType(Me.itemArray(Me.itemSelectedIndex), ItemClues)
                             Dim cno As Integer = Math.Abs(cid.ClueNo)
-                            len = GetNumberOfLines(Me.itemSedIndex, cno)  ' nnumber of line comprise this clue, including the first
+                            len = GetNumberOfLines(Me.itemSelectedIndex, cno)  ' nnumber of line comprise this clue, including the first
                             '  b)  the clue already is on-screen but the clue will be overlapped with the bottom line
-                            If (Me.itemSedIndex + len >= Me.itemTopIndex + maxLineOnOneScreen) Then
+                            If (Me.itemSelectedIndex + len >= Me.itemTopIndex + maxLineOnOneScreen) Then
                                 ' we need to scroll down , the same method as case (a)
-                                Me.itemTopIndex = Me.itemSedIndex
+                                Me.itemTopIndex = Me.itemSelectedIndex
                                 If Me.itemTopIndex + maxLineOnOneScreen > Me.itemArray.Count Then Me.itemTopIndex = Me.itemArray.Count - maxLineOnOneScreen
                                 ReDrawLines(0, maxLineOnOneScreen, False)
                             Else
                                 ' c ) the clue is completely on the screen
-                                ReDrawLines(Me.itemSedIndex - Me.itemTopIndex, len, False)
+                                ReDrawLines(Me.itemSelectedIndex - Me.itemTopIndex, len, False)
                             End If
                         End If
 
@@ -385,12 +385,12 @@ Public NotInheritable Class CluesListView
 
     Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
         ' Determine which clue clicked
-        Dim mY As Integer = e.Y \ Me.yellowHeight
+        Dim mY As Integer = e.Y \ Me.rowHeight
         If mY + Me.itemTopIndex >= Me.itemArray.Count Then Return
         If CType(Me.itemArray(mY + Me.itemTopIndex), ItemClues).ClueNo = 0 Then Exit Sub
         While CType(Me.itemArray(mY + Me.itemTopIndex), ItemClues).ClueNo < 0 : mY -= 1 : End While
-        Me.itemSedIndex = mY + Me.itemTopIndex
-        Dim tmp_itemIndex As Integer = Me.itemSedIndex
+        Me.itemSelectedIndex = mY + Me.itemTopIndex
+        Dim tmp_itemIndex As Integer = Me.itemSelectedIndex
 
         ' Determine the number of line need to invert
         Dim cid As ItemClues = CType(Me.itemArray(tmp_itemIndex), ItemClues)
@@ -415,13 +415,13 @@ Public NotInheritable Class CluesListView
 
     Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
         ' The click fires only when the release lands on a line of the clue selected at MouseDown.
-        Dim mY As Integer = e.Y \ Me.yellowHeight
+        Dim mY As Integer = e.Y \ Me.rowHeight
         If mY + Me.itemTopIndex >= Me.itemArray.Count Then Exit Sub
-        If Me.itemSedIndex = -1 Then Exit Sub
+        If Me.itemSelectedIndex = -1 Then Exit Sub
         Dim clickedNo As Integer = Math.Abs(CType(Me.itemArray(mY + Me.itemTopIndex), ItemClues).ClueNo)
-        Dim cid As ItemClues = CType(Me.itemArray(Me.itemSedIndex), ItemClues)
+        Dim cid As ItemClues = CType(Me.itemArray(Me.itemSelectedIndex), ItemClues)
         If clickedNo = cid.ClueNo Then
-            RaiseEvent ClueClicked(CType(Me.itemArray(Me.itemSedIndex), ItemClues).ClueIndex)
+            RaiseEvent ClueClicked(CType(Me.itemArray(Me.itemSelectedIndex), ItemClues).ClueIndex)
         End If
     End Sub
     ' ===================================================
@@ -431,19 +431,19 @@ Public NotInheritable Class CluesListView
     Public Property ClueNo() As Integer
         Get
             ' return the selected item for the caller
-            If itemSedIndex = -1 Then Return 0
+            If itemSelectedIndex = -1 Then Return 0
             ' 0 when nothing is selected. Otherwise this is always the positive number of a first
             ' line.
-            Return CType(Me.itemArray(Me.itemSedIndex), ItemClues).ClueNo
+            Return CType(Me.itemArray(Me.itemSelectedIndex), ItemClues).ClueNo
         End Get
         Set(ByVal Value As Integer)
             ' implementing this for solving the puzzle
             If (Value = 0) Then
-                Me.itemSedIndex = -1
+                Me.itemSelectedIndex = -1
                 Me.RefreshLines()
             Else
-                ' A nonzero value must be a clue number in needsClueNoPositions.
-                Me.itemSedIndex = DirectCast(Me.needsClueNoPositions(Value), Integer)
+                ' A nonzero value must be a clue number in clueNoPositions.
+                Me.itemSelectedIndex = DirectCast(Me.clueNoPositions(Value), Integer)
                 Me.EnsureVisible()
                 RefreshLines()
             End If
@@ -455,13 +455,13 @@ Public NotInheritable Class CluesListView
     Public Function EnsureVisible() As Boolean
         ' ideally the whole item should visible
         ' not so restricted, we can have partially visible
-        If Me.itemSedIndex >= Me.itemTopIndex AndAlso Me.itemSedIndex < Me.itemTopIndex + Me.maxLineOnOneScreen Then
+        If Me.itemSelectedIndex >= Me.itemTopIndex AndAlso Me.itemSelectedIndex < Me.itemTopIndex + Me.maxLineOnOneScreen Then
             ' Partial visibility is enough: only the first line is checked.
             Return True
         End If
         ' Moves the clue to the top, clamped so the page ends at the last item. False tells the
         ' caller a redraw is needed.
-        Me.itemTopIndex = Me.itemSedIndex
+        Me.itemTopIndex = Me.itemSelectedIndex
 
         If Me.itemTopIndex + Me.maxLineOnOneScreen >= Me.itemArray.Count Then
             Me.itemTopIndex = Me.itemArray.Count - Me.maxLineOnOneScreen
@@ -505,12 +505,12 @@ Public NotInheritable Class CluesListView
             splitLine.Font = New Font(Me.Font.Name, Me.Font.Size, Me.Font.Style)
 
             Dim selectedClueNo As Integer = Me.ClueNo
-            Me.needsClueNoPositions.Clear()
+            Me.clueNoPositions.Clear()
             Me.itemArray.Clear()
             For index As Integer = 0 To m_Clues.Length - 1
                 Dim lines As String() = splitLine.SplitIntoLines(m_Clues(index).Text)
                 ' Hashtable.Add throws on a duplicate clue number.
-                Me.needsClueNoPositions.Add(m_Clues(index).ClueNo, Me.itemArray.Count)
+                Me.clueNoPositions.Add(m_Clues(index).ClueNo, Me.itemArray.Count)
                 For i As Integer = 0 To lines.Length - 1
                     If i = 0 Then
                         Me.itemArray.Add(New ItemClues(m_Clues(index).ClueNo, index, lines(0)))
@@ -520,18 +520,18 @@ Public NotInheritable Class CluesListView
                 Next
             Next
             splitLine.Dispose()
-            yellowHeight = Me.screenBufferGraphics.MeasureString("M", Me.Font).ToSize.Height + textBottomPady
+            rowHeight = Me.screenBufferGraphics.MeasureString("M", Me.Font).ToSize.Height + textBottomPady
             ' The chosen clue's first line has moved with the new wrapping.
-            If selectedClueNo <> 0 Then Me.itemSedIndex = DirectCast(Me.needsClueNoPositions(selectedClueNo), Integer)
+            If selectedClueNo <> 0 Then Me.itemSelectedIndex = DirectCast(Me.clueNoPositions(selectedClueNo), Integer)
         End If
         Dim needAddADum As Boolean = False
         ' When the height is not a whole number of rows, the partial row is counted and a blank
         ' dummy line is added so it gets cleared. For example, 200 / 16 = 12.5 gives 13 rows.
-        If Me.Height \ yellowHeight * yellowHeight = Me.Height Then
+        If Me.Height \ rowHeight * rowHeight = Me.Height Then
             needAddADum = False
-            maxLineOnOneScreen = Me.Height \ yellowHeight
+            maxLineOnOneScreen = Me.Height \ rowHeight
         Else
-            maxLineOnOneScreen = Convert.ToInt32(Math.Ceiling(Me.Height / yellowHeight))
+            maxLineOnOneScreen = Convert.ToInt32(Math.Ceiling(Me.Height / rowHeight))
             needAddADum = True
         End If
         Me.vsb.Bounds = New Rectangle(Me.Width - Me.vsb.Width, 0, Me.vsb.Width, Me.Height)
@@ -568,7 +568,7 @@ Public NotInheritable Class CluesListView
             End If
             Me.vsb.Maximum = Me.itemArray.Count - 3
             ' A page step moves one row less than a full screen.
-            Me.vsb.LargeChange = Me.Height \ Me.yellowHeight - 1
+            Me.vsb.LargeChange = Me.Height \ Me.rowHeight - 1
         End If
         ReDrawLines(0, maxLineOnOneScreen, False)
     End Sub

@@ -50,8 +50,8 @@ Public NotInheritable Class FormatPUZ
             Dim pDataClues As Integer = pos
             Dim lstAcross As New System.Collections.ArrayList
             Dim lstDown As New System.Collections.ArrayList
-            Dim CurrentCell As Integer = 1
-            Dim isNumtaskConsidered As Boolean = False
+            Dim clueNumber As Integer = 1
+            Dim isnum As Boolean = False
             Dim x As Integer = 0, y As Integer = 0
 
             For index As Integer = 0 To length - 1
@@ -61,24 +61,24 @@ Public NotInheritable Class FormatPUZ
                         ' In the first column, a cell starts an across word when the cell to its
                         ' right also takes a letter.
                         If mData(index + PUZ_HEADER_SIZE + 1) <> PUZ_BLANK_CELL Then
-                            isNumtaskConsidered = True
-                            lstAcross.Add(New Clue(CurrentCell, GetNextString(pDataClues)))
+                            isnum = True
+                            lstAcross.Add(New Clue(clueNumber, GetNextString(pDataClues)))
                         End If
                     ElseIf (x <> GridWidth AndAlso mData(index + PUZ_HEADER_SIZE - 1) = PUZ_BLANK_CELL AndAlso x + 1 <> GridWidth AndAlso mData(index + PUZ_HEADER_SIZE + 1) <> PUZ_BLANK_CELL) Then
-                        isNumtaskConsidered = True
-                        lstAcross.Add(New Clue(CurrentCell, GetNextString(pDataClues)))
+                        isnum = True
+                        lstAcross.Add(New Clue(clueNumber, GetNextString(pDataClues)))
                     End If
 
                     If y = 0 Then
                         ' In the top row, a cell starts a down word when the cell below it also
                         ' takes a letter.
                         If mData(index + PUZ_HEADER_SIZE + GridWidth) <> PUZ_BLANK_CELL Then
-                            isNumtaskConsidered = True
-                            lstDown.Add(New Clue(CurrentCell, GetNextString(pDataClues)))
+                            isnum = True
+                            lstDown.Add(New Clue(clueNumber, GetNextString(pDataClues)))
                         End If
                     ElseIf (y <> GridHeight AndAlso mData(index + PUZ_HEADER_SIZE - GridWidth) = PUZ_BLANK_CELL AndAlso y + 1 <> GridHeight AndAlso mData(index + PUZ_HEADER_SIZE + GridWidth) <> PUZ_BLANK_CELL) Then
-                        isNumtaskConsidered = True
-                        lstDown.Add(New Clue(CurrentCell, GetNextString(pDataClues)))
+                        isnum = True
+                        lstDown.Add(New Clue(clueNumber, GetNextString(pDataClues)))
                     End If
                     If mData(index + PUZ_HEADER_SIZE) <> PUZ_EMPTY_CELL Then
                         Cells(index) = New Cell(" "c) ' cell
@@ -88,11 +88,11 @@ Public NotInheritable Class FormatPUZ
                     End If
 
                     ' A cell gets one number even when it starts both an across and a down word.
-                    If isNumtaskConsidered Then
-                        Cells(index).Number = CurrentCell
-                        NumberTable.Add(CurrentCell, index)
-                        CurrentCell += 1
-                        isNumtaskConsidered = False
+                    If isnum Then
+                        Cells(index).Number = clueNumber
+                        NumberTable.Add(clueNumber, index)
+                        clueNumber += 1
+                        isnum = False
                     End If
                 Else
                     Cells(index) = New Cell()

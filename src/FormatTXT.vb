@@ -39,8 +39,8 @@ Public Class FormatTXT
     Private Sub Parse()
         Dim aCluesList As New ArrayList
         Dim dCluesList As New ArrayList
-        Dim aBlacks As New ArrayList
-        Dim dBlacks As New ArrayList
+        Dim acrossClues As New ArrayList
+        Dim downClues As New ArrayList
         Dim data() As Byte = Load()
 
         ' Create an XmlReader
@@ -105,7 +105,7 @@ Public Class FormatTXT
                             ' ============ LOAD ALL CELLS ============
                             ReDim Cells(puzzlegrid.Length - 1)
 
-                            Dim layer As Integer = 1
+                            Dim clueNumber As Integer = 1
                             Dim isnum As Boolean = False
                             Dim ix, iy As Integer
                             ' One character per cell. Neighbours are i±1 across and i±GridWidth
@@ -122,7 +122,7 @@ Public Class FormatTXT
                                             ' In the first column, a cell starts an across word
                                             ' when the next cell is not black.
                                             isnum = True
-                                            aBlacks.Add(layer)
+                                            acrossClues.Add(clueNumber)
                                         End If
                                     Else
                                         ' second to last
@@ -134,7 +134,7 @@ Public Class FormatTXT
                                             ' one must not be. The last column is excluded, so i+1
                                             ' never wraps into the next row.
                                             isnum = True
-                                            aBlacks.Add(layer)
+                                            acrossClues.Add(clueNumber)
                                         End If
                                     End If
 
@@ -146,7 +146,7 @@ Public Class FormatTXT
                                             ' In the first row, a cell starts a down word when the
                                             ' cell below is not black.
                                             isnum = True
-                                            dBlacks.Add(layer)
+                                            downClues.Add(clueNumber)
                                         End If
                                     Else
                                         ' second to last
@@ -158,7 +158,7 @@ Public Class FormatTXT
                                             ' below must not be. The bottom row is excluded, so
                                             ' i+GridWidth stays inside the grid.
                                             isnum = True
-                                            dBlacks.Add(layer)
+                                            downClues.Add(clueNumber)
                                         End If
                                     End If
 
@@ -173,9 +173,9 @@ Public Class FormatTXT
                                     ' A cell starting both an across and a down word takes one
                                     ' shared number.
                                     If isnum Then
-                                        Cells(i).Number = layer
-                                        NumberTable.Add(layer, i)
-                                        layer += 1
+                                        Cells(i).Number = clueNumber
+                                        NumberTable.Add(clueNumber, i)
+                                        clueNumber += 1
                                         isnum = False
                                     End If
 
@@ -212,7 +212,7 @@ Public Class FormatTXT
 
                         Case "across"
                             ' get clues here
-                            Dim iscurClue As Integer
+                            Dim clueIndex As Integer
 
                             ' There is one clue per line, and blank lines are skipped. The nth
                             ' non-blank line takes the nth across start number, so the grid must
@@ -224,21 +224,21 @@ Public Class FormatTXT
                             Dim tarray() As String = across.Split(Chr(10))
                             ' =====================Strip all format chars=====================
 
-                            iscurClue = 0
+                            clueIndex = 0
                             For Each across In tarray
                                 ' =====================Strip all format chars=====================
                                 across = across.Trim
                                 ' =====================Strip all format chars=====================
                                 If across.Length > 0 Then
-                                    aCluesList.Add(New Clue(CInt(aBlacks.Item(iscurClue)), across))
-                                    iscurClue += 1
+                                    aCluesList.Add(New Clue(CInt(acrossClues.Item(clueIndex)), across))
+                                    clueIndex += 1
                                 End If
                             Next
 
                             ' For example, 10 across starts with only 9 clue lines fails here with
                             ' a specific message. Extra lines fail earlier, in Item, with the
                             ' generic message.
-                            If aCluesList.Count <> aBlacks.Count Then
+                            If aCluesList.Count <> acrossClues.Count Then
                                 Throw New XmlException("The across clues total does not match the grid across clues total.", Nothing)
                             End If
 
@@ -249,7 +249,7 @@ Public Class FormatTXT
 
                         Case "down"
                             ' get clues here
-                            Dim iscurClue As Integer
+                            Dim clueIndex As Integer
 
                             Dim down As String = xmlread.ReadString()
                             ' =====================Strip all format chars=====================
@@ -258,7 +258,7 @@ Public Class FormatTXT
                             Dim tarray() As String = down.Split(Chr(10))
                             ' =====================Strip all format chars=====================
 
-                            iscurClue = 0
+                            clueIndex = 0
                             For Each down In tarray
                                 ' =====================Strip all format chars=====================
                                 down = down.Trim
@@ -266,12 +266,12 @@ Public Class FormatTXT
                                 If down.Length > 0 Then
                                     ' Down clues take the down start numbers in grid order, the
                                     ' same way as the across clues.
-                                    dCluesList.Add(New Clue(CInt(dBlacks.Item(iscurClue)), down))
-                                    iscurClue += 1
+                                    dCluesList.Add(New Clue(CInt(downClues.Item(clueIndex)), down))
+                                    clueIndex += 1
                                 End If
                             Next
 
-                            If dCluesList.Count <> dBlacks.Count Then
+                            If dCluesList.Count <> downClues.Count Then
                                 Throw New XmlException("The down clues total does not match the grid down clues total.", Nothing)
                             End If
 

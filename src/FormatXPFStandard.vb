@@ -30,7 +30,7 @@ Public Class FormatXPFStandard
         Dim clueArray As New ArrayList
         Dim downClueArray As New ArrayList
         Dim clueObj As Clue
-        Dim iscurClue As Integer
+        Dim clueIndex As Integer
         Dim curClueState As ClueState
         Dim acrossClues As New ArrayList
         Dim downClues As New ArrayList
@@ -99,7 +99,7 @@ Public Class FormatXPFStandard
                             Dim line As String = xmlread.ReadString()
 
                             Dim isnum As Boolean = False
-                            Dim layer As Integer = 1
+                            Dim clueNumber As Integer = 1
 
                             Dim i, ix, iy As Integer
                             Dim posIndex As Integer
@@ -146,7 +146,7 @@ Public Class FormatXPFStandard
                                             ' In the first column, a cell starts an across word
                                             ' when the cell to its right is not black.
                                             isnum = True
-                                            acrossClues.Add(layer)
+                                            acrossClues.Add(clueNumber)
                                         End If
                                     Else
                                         ' second to last
@@ -159,7 +159,7 @@ Public Class FormatXPFStandard
                                             ' excluded, so the right neighbour is never read from
                                             ' the next row.
                                             isnum = True
-                                            acrossClues.Add(layer)
+                                            acrossClues.Add(clueNumber)
                                         End If
                                     End If
 
@@ -171,7 +171,7 @@ Public Class FormatXPFStandard
                                             ' In the first row, a cell starts a down word when the
                                             ' cell below is not black.
                                             isnum = True
-                                            downClues.Add(layer)
+                                            downClues.Add(clueNumber)
                                         End If
                                     Else
                                         ' second to last
@@ -183,21 +183,21 @@ Public Class FormatXPFStandard
                                             ' below must not be. The bottom row is excluded, so
                                             ' nothing is read past the grid.
                                             isnum = True
-                                            downClues.Add(layer)
+                                            downClues.Add(clueNumber)
                                         End If
                                     End If
 
                                 End If
 
-                                ' ============ SET LAYER ============
+                                ' ============ SET NUMBER ============
                                 If isnum Then
                                     ' A cell that starts both an across and a down word gets one
                                     ' shared number. For example, a top-left cell starting both
                                     ' words is 1 in both lists.
-                                    Cells(i).Number = layer
+                                    Cells(i).Number = clueNumber
                                     ' Maps each clue number to its cell index.
-                                    NumberTable.Add(layer, i)
-                                    layer += 1
+                                    NumberTable.Add(clueNumber, i)
+                                    clueNumber += 1
                                     isnum = False
                                 End If
 
@@ -224,7 +224,7 @@ Public Class FormatXPFStandard
 
                         Case "across"
                             ' get clues here
-                            iscurClue = 0
+                            clueIndex = 0
                             ' The nth clue element takes the nth across start number, so the grid
                             ' must come before this element. More clues than starts throws.
                             While xmlread.Read()
@@ -242,11 +242,11 @@ Public Class FormatXPFStandard
                                                 curClueState = ClueState.Wrong
 
                                         End Select
-                                        clueObj = New Clue(CInt(acrossClues.Item(iscurClue)), xmlread.ReadString)
+                                        clueObj = New Clue(CInt(acrossClues.Item(clueIndex)), xmlread.ReadString)
                                         clueObj.ClueState = curClueState
 
                                         clueArray.Add(clueObj)
-                                        iscurClue += 1
+                                        clueIndex += 1
                                     End If
 
                                 ElseIf xmlread.NodeType = XmlNodeType.EndElement Then
@@ -262,7 +262,7 @@ Public Class FormatXPFStandard
 
                         Case "down"
                             ' get clues here
-                            iscurClue = 0
+                            clueIndex = 0
                             While xmlread.Read()
                                 If xmlread.NodeType = XmlNodeType.Element Then
                                     If xmlread.LocalName = "clue" Then
@@ -277,10 +277,10 @@ Public Class FormatXPFStandard
                                         End Select
                                         ' Down clue numbers come in grid order from downClues, the
                                         ' same way as the across clues.
-                                        clueObj = New Clue(CInt(downClues.Item(iscurClue)), xmlread.ReadString)
+                                        clueObj = New Clue(CInt(downClues.Item(clueIndex)), xmlread.ReadString)
                                         clueObj.ClueState = curClueState
                                         downClueArray.Add(clueObj)
-                                        iscurClue += 1
+                                        clueIndex += 1
                                     End If
 
                                 ElseIf xmlread.NodeType = XmlNodeType.EndElement Then

@@ -12,8 +12,8 @@ Public Class Options
     Private ReadOnly cfgFilename As String
 
     ' Declare private variables that hold the values of the settings
-    Private v_v As Boolean
-    Private h_v As Boolean
+    Private showVsb_v As Boolean
+    Private showHsb_v As Boolean
     Private lastPuzzle_v As String
     Private zoom_v As Integer
     Private skipTNB_v As Boolean
@@ -57,8 +57,8 @@ Public Class Options
         ' defaults, never a mix of file values and defaults.
         If readOk = False Then
             ' any problems reading config: reset defaults
-            v_v = True
-            h_v = True
+            showVsb_v = True
+            showHsb_v = True
             lastPuzzle_v = ""
             ' 75 must stay one of the three zoom values Read accepts (50, 75, 100).
             zoom_v = 75
@@ -102,9 +102,9 @@ Public Class Options
                             xmlReader.MoveToNextAttribute()
                             ' Flags are stored as "0" or "1". Any non-zero number becomes True,
                             ' and a non-numeric value throws.
-                            v_v = Convert.ToBoolean(Convert.ToInt16(xmlReader.Value))
+                            showVsb_v = Convert.ToBoolean(Convert.ToInt16(xmlReader.Value))
                             xmlReader.MoveToNextAttribute()
-                            h_v = Convert.ToBoolean(Convert.ToInt16(xmlReader.Value))
+                            showHsb_v = Convert.ToBoolean(Convert.ToInt16(xmlReader.Value))
                             xmlReader.MoveToNextAttribute()
                             zoom_v = Convert.ToInt16(xmlReader.Value)
                             ' Any other zoom is treated as a corrupt file.
@@ -169,8 +169,8 @@ Public Class Options
             .WriteLine(" lastPuzzle=""" & Security.SecurityElement.Escape(lastPuzzle_v) & """")
             ' Convert.ToInt16(True) gives 1, not -1 as CInt would, which matches the "0"/"1" that
             ' Read expects.
-            .WriteLine(" vsb=""" & CStr(Convert.ToInt16(v_v)) & """")
-            .WriteLine(" hsb=""" & CStr(Convert.ToInt16(h_v)) & """")
+            .WriteLine(" vsb=""" & CStr(Convert.ToInt16(showVsb_v)) & """")
+            .WriteLine(" hsb=""" & CStr(Convert.ToInt16(showHsb_v)) & """")
             .WriteLine(" zoom=""" & CStr(Convert.ToInt16(zoom_v)) & """")
             .WriteLine(" skipToNextBlank=""" & CStr(Convert.ToInt16(GameOptions.SkipToNextBlank)) & """")
             .WriteLine(" ShowIncorrect=""" & CStr(Convert.ToInt16(showIncorrect_v)) & """")
@@ -208,19 +208,19 @@ Public Class Options
 
     Public Property ShowVsb() As Boolean
         Get
-            Return v_v
+            Return showVsb_v
         End Get
         Set(ByVal Value As Boolean)
-            v_v = Value
+            showVsb_v = Value
         End Set
     End Property
 
     Public Property ShowHsb() As Boolean
         Get
-            Return h_v
+            Return showHsb_v
         End Get
         Set(ByVal Value As Boolean)
-            h_v = Value
+            showHsb_v = Value
         End Set
     End Property
 

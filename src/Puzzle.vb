@@ -21,10 +21,10 @@ Public MustInherit Class Puzzle
 #End Region
 
 #Region "Private fields"
-    Private Answers As Boolean
+    Private _hasAnswers As Boolean
 
     'Grid Elements
-    Private MemoryGraphics As Bitmap
+    Private MemoryBitmap As Bitmap
     Private g As Graphics
     Private gridPen As Pen = New Pen(Color.Black)
     Private blackBrush As SolidBrush = New SolidBrush(Color.Black)
@@ -73,7 +73,7 @@ Public MustInherit Class Puzzle
     Private _numberFont As Font
     Private _numberFontLocation As Point
     Private _numberTable As Hashtable = New Hashtable
-    Private up As ClickDrag
+    Private press As ClickDrag
     ''' <summary>
     ''' _cellsBlankTotal is the number of letter cells; completion compares _cellsCorrectTotal
     ''' against it.
@@ -402,13 +402,13 @@ Public MustInherit Class Puzzle
         vsb.Visible = vsb2
         hsb.Visible = hsb2
 
-        ' MemoryGraphics that holds the image
-        If Me.MemoryGraphics Is Nothing Then
+        ' MemoryBitmap that holds the image
+        If Me.MemoryBitmap Is Nothing Then
             ' Creates Bitmap that holds the whole grid
-            Me.MemoryGraphics = New Bitmap(gridPixelW, gridPixelH)
+            Me.MemoryBitmap = New Bitmap(gridPixelW, gridPixelH)
 
             ' Creates a Graphics from the memory Bitmap
-            g = Graphics.FromImage(Me.MemoryGraphics)
+            g = Graphics.FromImage(Me.MemoryBitmap)
 
             ' Draws grid number and letters onto memory bmp
             Me.DrawGrid()
@@ -450,7 +450,7 @@ Public MustInherit Class Puzzle
 
         Dim pos_x As Int32
         Dim pos_y As Int32
-        Dim dullPen As SolidBrush
+        Dim pencilBrush As SolidBrush
         Dim textSize As Size
         Dim textSizeF As SizeF
 
@@ -510,11 +510,11 @@ Public MustInherit Class Puzzle
                                 ' zoom.
                                 g.DrawString(currentCell.Letter, _letterFont, letterBrush, pos_x + (_cellSize - i) \ 2 + 2, pos_y + _letterOffsetY)
                             Else
-                                dullPen = New SolidBrush(Common.GameOptions.PencilColor)
+                                pencilBrush = New SolidBrush(Common.GameOptions.PencilColor)
 
-                                g.DrawString(currentCell.Letter, _letterFont, dullPen, pos_x + (_cellSize - i) \ 2 + 2, pos_y + _letterOffsetY)
+                                g.DrawString(currentCell.Letter, _letterFont, pencilBrush, pos_x + (_cellSize - i) \ 2 + 2, pos_y + _letterOffsetY)
 
-                                dullPen.Dispose()
+                                pencilBrush.Dispose()
                             End If
                         End If
 
@@ -584,7 +584,7 @@ Public MustInherit Class Puzzle
     ''' </summary>
     Private Sub DrawCell(ByVal x As Int32, ByVal y As Int32)
         Dim num As Int32 = x + y * gridW
-        Dim sf As SolidBrush
+        Dim bgBrush As SolidBrush
         Dim i As Int32
         Dim tempBrush As SolidBrush
         Dim textSize As Size
@@ -613,9 +613,9 @@ Public MustInherit Class Puzzle
             Case Common.CellType.Blank
 
                 ' Draw background
-                sf = New SolidBrush(currentCell.BackColor)
-                g.FillRectangle(sf, x, y, _cellSize, _cellSize)
-                sf.Dispose()
+                bgBrush = New SolidBrush(currentCell.BackColor)
+                g.FillRectangle(bgBrush, x, y, _cellSize, _cellSize)
+                bgBrush.Dispose()
 
                 ' Draw border
                 g.DrawRectangle(gridPen, x, y, _cellSize, _cellSize)
@@ -703,7 +703,7 @@ Public MustInherit Class Puzzle
         gBuffered.Clear(GRID_BACKCOLOR)
 
         ' Draws the selected portion of bmp onto the Graphics (Control)
-        gBuffered.DrawImage(MemoryGraphics, offsetPixelX, offsetPixelY, New Rectangle(offsetCellX * _cellSize, offsetCellY * _cellSize, Me.Width, Me.Height), GraphicsUnit.Pixel)
+        gBuffered.DrawImage(MemoryBitmap, offsetPixelX, offsetPixelY, New Rectangle(offsetCellX * _cellSize, offsetCellY * _cellSize, Me.Width, Me.Height), GraphicsUnit.Pixel)
 
         ' draw image to screen
         e.Graphics.DrawImage(bmpBuffer, 0, 0)
@@ -722,14 +722,14 @@ Public MustInherit Class Puzzle
     End Property
 
     ''' <summary>
-    ''' letterBrush, numberBrush and g exist only once MemoryGraphics has been created, so they are
+    ''' letterBrush, numberBrush and g exist only once MemoryBitmap has been created, so they are
     ''' disposed under the same test.
     ''' </summary>
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         MyBase.Dispose(disposing)
 
-        If Not MemoryGraphics Is Nothing Then
-            MemoryGraphics.Dispose()
+        If Not MemoryBitmap Is Nothing Then
+            MemoryBitmap.Dispose()
             g.Dispose()
             letterBrush.Dispose()
             numberBrush.Dispose()
@@ -859,7 +859,7 @@ Public MustInherit Class Puzzle
 
         ' Starts a press. The selection changes on mouse up only if the pointer never left this
         ' cell.
-        up = New ClickDrag(Me.gridW, x, y)
+        press = New ClickDrag(Me.gridW, x, y)
     End Sub
 
     ''' <summary>
@@ -932,19 +932,19 @@ Public MustInherit Class Puzzle
     ''' False for this press, and further moves scroll the grid one cell per step.
     ''' </summary>
     Protected Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
-        If up.Clicked = False Then Exit Sub
+        If press.Clicked = False Then Exit Sub
 
         Dim x As Int32
         Dim y As Int32
 
-        If up.InBounds = True Then
+        If press.InBounds = True Then
 
             ' check whether the pointer has left the clicked cell
             x = (e.X - Me.offsetPixelX) \ Me._cellSize + Me.offsetCellX
             y = (e.Y - Me.offsetPixelY) \ Me._cellSize + Me.offsetCellY
 
-            If up.Bounds.IntersectsWith(New Rectangle(x, y, 1, 1)) = False Then
-                up.InBounds = False
+            If press.Bounds.IntersectsWith(New Rectangle(x, y, 1, 1)) = False Then
+                press.InBounds = False
             End If
 
             Exit Sub
@@ -954,8 +954,8 @@ Public MustInherit Class Puzzle
         y = (e.Y - Me.offsetPixelY) \ Me._cellSize + Me.offsetCellY
 
         'We want to make it so that they can scroll with mouse:
-        If x <> up.X Then
-            If x < up.X AndAlso Me.offsetCellX > 0 Then
+        If x <> press.X Then
+            If x < press.X AndAlso Me.offsetCellX > 0 Then
 
                 If hsb.Visible = True Then
                     hsb.Value = hsb.Value - 1
@@ -965,27 +965,27 @@ Public MustInherit Class Puzzle
                 End If
 
                 ' After the view moves back one column, the same pointer position maps to the
-                ' previous column. up.X is set to match, so the next scroll needs another cell's
+                ' previous column. press.X is set to match, so the next scroll needs another cell's
                 ' movement.
-                up.X = x - 1
-            ElseIf x > up.X AndAlso Me.offsetPixelX = 0 Then
+                press.X = x - 1
+            ElseIf x > press.X AndAlso Me.offsetPixelX = 0 Then
                 If hsb.Visible = True Then
                     ' Caps the scroll, e.g. Maximum 14, LargeChange 11 → Value at most 3.
                     If hsb.Value + hsb.LargeChange <= hsb.Maximum Then
-                        up.X = x + 1
+                        press.X = x + 1
                         hsb.Value = hsb.Value + 1
                     End If
                 ElseIf Me.offsetCellX + Me.horizontal_cells_displayed <= gridW Then
                     Me.offsetCellX = Me.offsetCellX + 1
-                    up.X = x + 1
+                    press.X = x + 1
                     Invalidate()
                 End If
             End If
         End If
 
-        If y <> up.Y Then
+        If y <> press.Y Then
 
-            If y < up.Y AndAlso Me.offsetCellY > 0 Then
+            If y < press.Y AndAlso Me.offsetCellY > 0 Then
                 If vsb.Visible = True Then
                     vsb.Value = vsb.Value - 1
                 Else
@@ -993,16 +993,16 @@ Public MustInherit Class Puzzle
                     Invalidate()
                 End If
 
-                up.Y = y - 1
-            ElseIf y > up.Y AndAlso Me.offsetPixelY = 0 Then
+                press.Y = y - 1
+            ElseIf y > press.Y AndAlso Me.offsetPixelY = 0 Then
                 If vsb.Visible = True Then
                     If vsb.Value + vsb.LargeChange <= vsb.Maximum Then
                         vsb.Value = vsb.Value + 1
-                        up.Y = y + 1
+                        press.Y = y + 1
                     End If
                 ElseIf Me.offsetCellY + Me.vertical_cells_displayed <= gridH Then
                     Me.offsetCellY = Me.offsetCellY + 1
-                    up.Y = y + 1
+                    press.Y = y + 1
                     Invalidate()
                 End If
             End If
@@ -1010,33 +1010,33 @@ Public MustInherit Class Puzzle
     End Sub
 
     Protected Overrides Sub OnMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
-        If up.Clicked = False Then Exit Sub
+        If press.Clicked = False Then Exit Sub
 
-        up.Clicked = False
-        If up.InBounds = False Then Exit Sub
+        press.Clicked = False
+        If press.InBounds = False Then Exit Sub
         ' Cells with CellType 1 or less are never selected.
-        If _cells(up.Index).CellType <= 1 Then Exit Sub
+        If _cells(press.Index).CellType <= 1 Then Exit Sub
 
-        If up.Index = Me._selectedCell Then
+        If press.Index = Me._selectedCell Then
             ' a single click on the current selected cell changes direction
             Me.ChangeDirection()
-        ElseIf _cells(up.Index).BackColor.Equals(Common.GameOptions.CurrentWordHighlight) Then
+        ElseIf _cells(press.Index).BackColor.Equals(Common.GameOptions.CurrentWordHighlight) Then
             ' a click within the current word moves the selected cell
-            Me.DrawBlankAtSelectedCell(up.Index)
+            Me.DrawBlankAtSelectedCell(press.Index)
         ElseIf HighlightAcross = True Then
             ' try select across first
-            Dim n As Int32 = Me.FindNumberAtAcross(up.Index)
+            Dim n As Int32 = Me.FindNumberAtAcross(press.Index)
 
             If n = -1 Then
-                n = Me.FindNumberAtDown(up.Index)
+                n = Me.FindNumberAtDown(press.Index)
                 If n = -1 Then Exit Sub
 
                 Me.ResetSelectedCells()
-                Me._selectedCell = up.Index
+                Me._selectedCell = press.Index
                 Me.HighlightAcross = False
             Else
                 Me.ResetSelectedCells()
-                Me._selectedCell = up.Index
+                Me._selectedCell = press.Index
             End If
 
             ' Raise new clue event
@@ -1047,18 +1047,18 @@ Public MustInherit Class Puzzle
             Me.Update()
         Else
             ' try select down first
-            Dim n As Int32 = Me.FindNumberAtDown(up.Index)
+            Dim n As Int32 = Me.FindNumberAtDown(press.Index)
 
             If n = -1 Then
-                n = Me.FindNumberAtAcross(up.Index)
+                n = Me.FindNumberAtAcross(press.Index)
                 If n = -1 Then Exit Sub
 
                 Me.ResetSelectedCells()
-                Me._selectedCell = up.Index
+                Me._selectedCell = press.Index
                 Me.HighlightAcross = True
             Else
                 Me.ResetSelectedCells()
-                Me._selectedCell = up.Index
+                Me._selectedCell = press.Index
             End If
 
             ' Raise new clue event
@@ -1146,14 +1146,14 @@ Public MustInherit Class Puzzle
 
     ''' <summary>
     ''' Order matters. Old fonts are disposed before SetGridData creates new ones, and
-    ''' MemoryGraphics is set to Nothing so that OnResize rebuilds the bitmap at the new cell size.
+    ''' MemoryBitmap is set to Nothing so that OnResize rebuilds the bitmap at the new cell size.
     ''' </summary>
     Public Sub Zoom()
         _letterFont.Dispose()
         _numberFont.Dispose()
         SetGridData()
-        MemoryGraphics.Dispose()
-        MemoryGraphics = Nothing
+        MemoryBitmap.Dispose()
+        MemoryBitmap = Nothing
         g.Dispose()
         g = Nothing
 
@@ -2604,7 +2604,7 @@ Public MustInherit Class Puzzle
 
     Public Function CanCheckLetter() As Boolean
         ' Returns False once the puzzle is finished or when HasAnswers was set False.
-        If Me.Completed = True OrElse Me.Answers = False Then Return False
+        If Me.Completed = True OrElse Me._hasAnswers = False Then Return False
         ' Only a filled cell that is neither revealed nor already wrong can be checked.
         If _cells(Me.SelectedCell).Letter = " "c OrElse _cells(Me.SelectedCell).CellState = Common.CellState.Revealed OrElse _cells(Me.SelectedCell).CellState = Common.CellState.Wrong Then
             Return False
@@ -2614,7 +2614,7 @@ Public MustInherit Class Puzzle
     End Function
 
     Public Function CanCheckSelection() As Boolean
-        If Me.Completed = True OrElse Me.Answers = False Then Return False
+        If Me.Completed = True OrElse Me._hasAnswers = False Then Return False
         Dim selections() As Int32 = Me.GetSelections
         Dim num As Int32
 
@@ -2628,7 +2628,7 @@ Public MustInherit Class Puzzle
     End Function
 
     Public Function CanCheckAllLetters() As Boolean
-        If Me.Completed = True OrElse Me.Answers = False Then Return False
+        If Me.Completed = True OrElse Me._hasAnswers = False Then Return False
         Dim c As Puzzle.Cell
 
         For Each c In _cells
@@ -2641,14 +2641,14 @@ Public MustInherit Class Puzzle
     End Function
 
     Public Function CanRevealLetter() As Boolean
-        If Me.Completed = True OrElse Me.Answers = False Then Return False
+        If Me.Completed = True OrElse Me._hasAnswers = False Then Return False
         If _cells(Me.SelectedCell).CellState = Common.CellState.Revealed Then Return False
 
         Return True
     End Function
 
     Public Function CanRevealSelection() As Boolean
-        If Me.Completed = True OrElse Me.Answers = False Then Return False
+        If Me.Completed = True OrElse Me._hasAnswers = False Then Return False
         Dim selections() As Int32 = Me.GetSelections
         Dim num As Int32
 
@@ -2745,7 +2745,7 @@ Public MustInherit Class Puzzle
 
     Protected WriteOnly Property HasAnswers() As Boolean
         Set(ByVal Value As Boolean)
-            Me.Answers = Value
+            Me._hasAnswers = Value
         End Set
     End Property
 #End Region

@@ -7,36 +7,36 @@ Imports System.Collections
 Public Class SplitLines
     Implements IDisposable
 
-    Private m_g As Graphics
-    Private m_f As Font
+    Private m_graphics As Graphics
+    Private m_font As Font
     Private m_width As Integer
     Private m_start As Integer
 
     Public Sub New(ByVal g As Graphics, ByVal width As Integer)
-        m_g = g
+        m_graphics = g
         m_width = width
     End Sub
 
     Public Property Font() As Font
         Get
-            Return m_f
+            Return m_font
         End Get
         Set(ByVal Value As Font)
-            If m_f IsNot Nothing Then
-                m_f.Dispose()
-                m_f = Nothing
+            If m_font IsNot Nothing Then
+                m_font.Dispose()
+                m_font = Nothing
             End If
-            m_f = Value
+            m_font = Value
             ' This is the number of "M" widths that fit, and scanning starts there. For example, a
             ' width of 170 with a 10-pixel "M" starts at 17. Font must be set before Width.
-            m_start = m_width \ m_g.MeasureString("M", m_f).ToSize.Width
+            m_start = m_width \ m_graphics.MeasureString("M", m_font).ToSize.Width
         End Set
     End Property
 
     Public WriteOnly Property Width() As Integer
         Set(ByVal Value As Integer)
             m_width = Value
-            m_start = m_width \ m_g.MeasureString("M", m_f).ToSize.Width
+            m_start = m_width \ m_graphics.MeasureString("M", m_font).ToSize.Width
         End Set
     End Property
 
@@ -49,11 +49,11 @@ Public Class SplitLines
         Do
             ' An empty clue measures zero, so the result is one empty line and never an empty
             ' array.
-            If m_g.MeasureString(clue, m_f).Width > m_width Then
+            If m_graphics.MeasureString(clue, m_font).Width > m_width Then
                 'loop through to see how many characters we can squeeze in.
 
                 For i = m_start To clue.Length - 1
-                    s = m_g.MeasureString(clue.Substring(0, i + 1), m_f)
+                    s = m_graphics.MeasureString(clue.Substring(0, i + 1), m_font)
                     If s.Width <= m_width Then
                         If clue.Chars(i) = " " OrElse clue.Chars(i) = "-" Then
                             ' Remember the last space or hyphen that still fits.
@@ -101,8 +101,8 @@ Public Class SplitLines
     End Function
 
     Public Sub Dispose() Implements System.IDisposable.Dispose
-        If m_f IsNot Nothing Then m_f.Dispose()
-        m_f = Nothing
+        If m_font IsNot Nothing Then m_font.Dispose()
+        m_font = Nothing
     End Sub
 
 End Class

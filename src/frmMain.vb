@@ -63,7 +63,7 @@ Public Class frmMain
         End If
     End Sub
 
-    Private Sub mnuToolsReceiveViaLocal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsReceiveViaInfrared.Click
+    Private Sub mnuToolsReceiveViaInfrared_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsReceiveViaInfrared.Click
         dltPuzzles.ReceiveIR()
         dltPuzzles.Refresh()
     End Sub

@@ -68,17 +68,17 @@ Public Class frmNotepad
         tbxNotepad.Focus()
     End Sub
 
-    Private inputPanelHeight As Integer
+    Private notepadHeight As Integer
     Private Sub inputPanel_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles inpMain.EnabledChanged
         If inpMain.Enabled Then
             ' Shrinks only from full height, so repeated enabled events never subtract the
             ' keyboard twice. For example, 244 less an 80-pixel keyboard gives 164.
-            If tbxNotepad.Height = inputPanelHeight Then
+            If tbxNotepad.Height = notepadHeight Then
                 tbxNotepad.Height -= (inpMain.Bounds.Height)
             End If
         Else
-            If tbxNotepad.Height <> inputPanelHeight Then
-                tbxNotepad.Height = inputPanelHeight
+            If tbxNotepad.Height <> notepadHeight Then
+                tbxNotepad.Height = notepadHeight
             End If
         End If
     End Sub
@@ -86,7 +86,7 @@ Public Class frmNotepad
     Private Sub frmNotepad_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Must be recorded before the keyboard is enabled below, because that fires
         ' EnabledChanged, which measures against this height.
-        inputPanelHeight = tbxNotepad.Height
+        notepadHeight = tbxNotepad.Height
         tbxNotepad.MaxLength = 1024
         tbxNotepad.Focus()
         If inpMain.Enabled = False Then inpMain.Enabled = True
@@ -96,9 +96,9 @@ Public Class frmNotepad
         ' Portrait width 240 gives a 244-high text area, and any other width gives 164. That height is
         ' also the one the keyboard handler restores.
         If Me.Width = 240 Then
-            If tbxNotepad.Width <> 240 Then tbxNotepad.Size = New Size(Me.Width, 244) : inputPanelHeight = 244
+            If tbxNotepad.Width <> 240 Then tbxNotepad.Size = New Size(Me.Width, 244) : notepadHeight = 244
         Else
-            If tbxNotepad.Width <> 320 Then tbxNotepad.Size = New Size(Me.Width, 164) : inputPanelHeight = 164
+            If tbxNotepad.Width <> 320 Then tbxNotepad.Size = New Size(Me.Width, 164) : notepadHeight = 164
         End If
     End Sub
 

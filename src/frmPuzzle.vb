@@ -449,7 +449,7 @@ Public Class frmPuzzle
     Private positionLabel As System.Windows.Forms.TextBox
     Private downloadHandler As frmMain
     Private notepadForm As frmNotepad
-    Private notepadSize As Integer
+    Private puzzleHeight As Integer
     Private imgList As ImageList
 
     ''' <summary>
@@ -587,7 +587,7 @@ Public Class frmPuzzle
 
             ' Calculate puzzle height
             ' The height that leaves enough room for the clue box
-            Me.notepadSize = Me.Height - Me.clueBox.Height + 1
+            Me.puzzleHeight = Me.Height - Me.clueBox.Height + 1
 
             ' Select and highlight the first clue to show on the clue bar
             Dim firstClue As _mcInstance.Clue
@@ -601,9 +601,9 @@ Public Class frmPuzzle
 
                 ' Adjust puzzle location based on clue box alignment option
                 If _mcInstance.GameOptions.ClueboxAlignTop Then
-                    .Bounds = New Drawing.Rectangle(0, Me.clueBox.Height - 1, Me.Width, Me.notepadSize)
+                    .Bounds = New Drawing.Rectangle(0, Me.clueBox.Height - 1, Me.Width, Me.puzzleHeight)
                 Else
-                    .Bounds = New Rectangle(0, 0, Me.Width, Me.notepadSize)
+                    .Bounds = New Rectangle(0, 0, Me.Width, Me.puzzleHeight)
                 End If
 
                 ' True selects the across direction; the down list handler passes False.
@@ -739,17 +739,17 @@ Public Class frmPuzzle
         If Not Me.m_puzzle Is Nothing Then
 
             ' The panel is treated as newly opened only while the grid is at its full height, so
-            ' its height is subtracted once. With notepadSize 232 and a panel 80 tall, the grid
+            ' its height is subtracted once. With puzzleHeight 232 and a panel 80 tall, the grid
             ' becomes 152, and closing the panel restores 232.
-            If Me.inpMain.Enabled AndAlso Me.m_puzzle.Height = Me.notepadSize Then
+            If Me.inpMain.Enabled AndAlso Me.m_puzzle.Height = Me.puzzleHeight Then
                 ' Sip panel has been opened
                 ' Make the puzzle smaller by the sip panel height
                 Me.m_puzzle.Height -= Me.inpMain.Bounds.Height
                 Me.m_puzzle.EnsureViewable()
-            ElseIf Not Me.inpMain.Enabled AndAlso Me.m_puzzle.Height <> Me.notepadSize Then
+            ElseIf Not Me.inpMain.Enabled AndAlso Me.m_puzzle.Height <> Me.puzzleHeight Then
                 ' Sip panel has been closed
                 ' Restore puzzle to original height
-                Me.m_puzzle.Height = Me.notepadSize
+                Me.m_puzzle.Height = Me.puzzleHeight
             End If
 
             ' Reset overlapped controls' coords and dimensions
@@ -1012,9 +1012,9 @@ Public Class frmPuzzle
 
                 ' Same formula as in Open, so the grid keeps its one-pixel overlap with the clue
                 ' box after a resize.
-                Me.notepadSize = Me.Height - Me.clueBox.Height + 1
+                Me.puzzleHeight = Me.Height - Me.clueBox.Height + 1
 
-                Me.m_puzzle.Size = New Size(Me.Width, Me.notepadSize)
+                Me.m_puzzle.Size = New Size(Me.Width, Me.puzzleHeight)
                 Me.m_puzzle.EnsureViewable()
 
                 Me.clueBox.Size = New Size(Me.Width, Me.clueBox.Height)

@@ -12,11 +12,11 @@ Public Class frmPuzzleOptions
     End Sub
 
 #Region " Declarations "
-    Dim bFirstChange As Boolean = False
+    Dim bColorChanged As Boolean = False
 
     Private clrPicker As InTheHand.Windows.Forms.ColorDialog
 
-    Dim nPropPosition As Integer
+    Dim nTabHeight As Integer
 
     Private WithEvents clbCurrentLetterHighlight As New ColorBox
     Private WithEvents clbCurrentWordHighlight As New ColorBox
@@ -34,7 +34,7 @@ Public Class frmPuzzleOptions
     ''' </summary>
     Public ReadOnly Property RefreshGrid As Boolean
         Get
-            Return bFirstChange
+            Return bColorChanged
         End Get
     End Property
 #End Region
@@ -44,9 +44,9 @@ Public Class frmPuzzleOptions
     ''' Records the tab control's height before the input panel can shrink it. This is the baseline
     ''' that inpMain_EnabledChanged restores.
     ''' </summary>
-    Private Sub frmOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmPuzzleOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        nPropPosition = Me.tctrlMain.Height
+        nTabHeight = Me.tctrlMain.Height
 
         Me.ckbJumpToNextBlank.Checked = App.GameOptions.SkipToNextBlank
         Me.ckbShowIncorrect.Checked = App.GameOptions.ShowIncorrect
@@ -137,7 +137,7 @@ Public Class frmPuzzleOptions
             ' not counted as a change.
             If CType(sender, ColorBox).BackColor.ToArgb <> clrPicker.Color.ToArgb Then
                 CType(sender, ColorBox).BackColor = clrPicker.Color
-                bFirstChange = True
+                bColorChanged = True
             End If
         End If
         clrPicker.Dispose()
@@ -146,18 +146,18 @@ Public Class frmPuzzleOptions
 
     Private Sub Form_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
 
-        Dim bIsPhone As Boolean = False
+        Dim bNeedsLayout As Boolean = False
 
         ' A relayout is needed when the tab panel width does not match a form width of 240 or 320.
         ' For example, the 244-wide designer panel on a 240 form triggers it once, and after that
         ' the panel is 240.
         If Me.Width = 240 Then
-            If Not Me.pnlTab.Width = 240 Then bIsPhone = True
+            If Not Me.pnlTab.Width = 240 Then bNeedsLayout = True
         Else
-            If Not Me.pnlTab.Width = 320 Then bIsPhone = True
+            If Not Me.pnlTab.Width = 320 Then bNeedsLayout = True
         End If
 
-        If bIsPhone Then
+        If bNeedsLayout Then
 
             Me.pnlLine.Width = Me.Width
 
@@ -175,7 +175,7 @@ Public Class frmPuzzleOptions
 
             Me.tctrlMain.Size = Me.pnlTab.Size
             ' The new height is the baseline the input panel handler restores.
-            Me.nPropPosition = Me.tctrlMain.Height
+            Me.nTabHeight = Me.tctrlMain.Height
         End If
 
     End Sub
@@ -186,11 +186,11 @@ Public Class frmPuzzleOptions
         ElseIf inpMain.Enabled Then
 
             ' Shrinks only from the baseline, so repeated enable events never subtract twice.
-            If Me.tctrlMain.Height = Me.nPropPosition Then
+            If Me.tctrlMain.Height = Me.nTabHeight Then
                 Me.tctrlMain.Height -= inpMain.Bounds.Height
             End If
 
-        ElseIf Me.tctrlMain.Height <> Me.nPropPosition Then
+        ElseIf Me.tctrlMain.Height <> Me.nTabHeight Then
             Me.tctrlMain.Height += inpMain.Bounds.Height
         End If
 

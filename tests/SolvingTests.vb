@@ -17,7 +17,7 @@ Public Class SolvingTests
         Dim image As Bitmap = DirectCast(Member(list, "screenBufferImage"), Bitmap)
         Dim left As Integer = CInt(Member(list, "TextLeftPosition"))
         Dim longest As Integer = 0
-        For y As Integer = 0 To CInt(Member(list, "yellowHeight")) - 1
+        For y As Integer = 0 To CInt(Member(list, "rowHeight")) - 1
             Dim run As Integer = 0
             For x As Integer = left To image.Width - 1
                 run = If(image.GetPixel(x, y) = image.GetPixel(left - 2, y), 0, run + 1)
@@ -179,7 +179,7 @@ Public Class SolvingTests
                         CallMethod(toolbar, "OnButtonClick", New ToolBarButtonClickEventArgs(toolbar.Buttons(2)))
                         Dim down As Control = DirectCast(Member(f, "m_down"), Control)
                         Assert.True(down.Visible)
-                        Dim row As New MouseEventArgs(MouseButtons.Left, 1, 40, CInt(Member(down, "yellowHeight")) + 2, 0)
+                        Dim row As New MouseEventArgs(MouseButtons.Left, 1, 40, CInt(Member(down, "rowHeight")) + 2, 0)
                         CallMethod(down, "OnMouseDown", row)
                         CallMethod(down, "OnMouseUp", row)
                         Assert.False(down.Visible)
@@ -201,7 +201,7 @@ Public Class SolvingTests
     Sub AClueListThatFitsItsHeightExactlyShowsAndSelectsItsLastClue()
         Dim list As New CluesListView({New Clue(1, "One"), New Clue(2, "Two"), New Clue(3, "Three"), New Clue(4, "Four"), New Clue(5, "Five")})
         list.Bounds = New Rectangle(0, 0, 200, 100)
-        Dim row As Integer = CInt(Member(list, "yellowHeight"))
+        Dim row As Integer = CInt(Member(list, "rowHeight"))
         list.Height = 3 * row
         For i As Integer = 1 To 3
             CallMethod(list, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 40, 2 * row + 1, 0))
