@@ -379,8 +379,7 @@ Public NotInheritable Class CluesListView
             End If
             len = len + 1
         End While
-        Dim lenTmp As Integer = len
-        Return lenTmp
+        Return len
     End Function
 
     Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)

@@ -116,8 +116,7 @@ Module MCW
     ''' </summary>
     Public Sub Activate(ByVal formTitle As String)
         Dim ptr As IntPtr
-        Dim cls As String = Nothing
-        ptr = FindWindow(cls, formTitle)
+        ptr = FindWindow(Nothing, formTitle)
         If Not ptr.Equals(IntPtr.Zero) Then
             SetForegroundWindow(ptr)
         End If

@@ -451,8 +451,6 @@ Public MustInherit Class Puzzle
         Dim pos_x As Int32
         Dim pos_y As Int32
         Dim pencilBrush As SolidBrush
-        Dim textSize As Size
-        Dim textSizeF As SizeF
 
         For y = 0 To gridH - 1
 
@@ -495,14 +493,12 @@ Public MustInherit Class Puzzle
 
                         ' Draw number
                         If currentCell.Number <> 0 Then
-                            g.DrawString(currentCell.Number.ToString, _numberFont, numberBrush, CType(pos_x + 2, Single), CType(pos_y, Single))
+                            g.DrawString(currentCell.Number.ToString, _numberFont, numberBrush, pos_x + 2, pos_y)
                         End If
 
                         ' Draw letter
                         If currentCell.Letter <> " "c Then
-                            textSizeF = g.MeasureString(currentCell.Letter, _letterFont)
-                            textSize = textSizeF.ToSize
-                            i = textSize.Width
+                            i = g.MeasureString(currentCell.Letter, _letterFont).ToSize.Width
                             If currentCell.Pen = True Then
                                 ' Centres the measured letter across the cell and shifts it 2
                                 ' pixels right, e.g. cell 24, letter 10 wide → pos_x + 9. The
@@ -587,8 +583,6 @@ Public MustInherit Class Puzzle
         Dim bgBrush As SolidBrush
         Dim i As Int32
         Dim tempBrush As SolidBrush
-        Dim textSize As Size
-        Dim textSizeF As SizeF
 
         ' x and y are reused below as the cell's pixel position.
         Dim currentCell As Cell = _cells(num)
@@ -622,14 +616,12 @@ Public MustInherit Class Puzzle
 
                 ' Draw number
                 If currentCell.Number <> 0 Then
-                    g.DrawString(currentCell.Number.ToString, _numberFont, numberBrush, CType(x + 2, Single), CType(y, Single))
+                    g.DrawString(currentCell.Number.ToString, _numberFont, numberBrush, x + 2, y)
                 End If
 
                 ' Draw letter
                 If currentCell.Letter <> " "c Then
-                    textSizeF = g.MeasureString(currentCell.Letter, _letterFont)
-                    textSize = textSizeF.ToSize
-                    i = textSize.Width
+                    i = g.MeasureString(currentCell.Letter, _letterFont).ToSize.Width
                     If currentCell.Pen = True Then
                         g.DrawString(currentCell.Letter, _letterFont, letterBrush, x + (_cellSize - i) \ 2 + 2, y + _letterOffsetY)
                     Else
@@ -788,7 +780,6 @@ Public MustInherit Class Puzzle
         Dim cellNo As Int32 = DirectCast(Me._numberTable(clueNumber), Int32)
 
         Dim i As Int32 = 0
-        Dim o As Color
 
         ' set current word's colors
         If Me.HighlightAcross = True Then
@@ -809,7 +800,7 @@ Public MustInherit Class Puzzle
                 Me.DrawCell(cellNo Mod Me.gridW, cellNo \ Me.gridW)
 
                 cellNo = cellNo + 1
-            Loop While cellNo Mod Me.gridW <> 0 AndAlso Me._cells(cellNo).CellType > 1
+            Loop While cellNo Mod Me.gridW <> 0 AndAlso Me._cells(cellNo).CellType > Common.CellType.Black
         Else
             Do
                 Me.highlightedColors(i) = _cells(cellNo).BackColor
@@ -818,9 +809,7 @@ Public MustInherit Class Puzzle
                 If cellNo = Me._selectedCell Then
                     _cells(cellNo).BackColor = Common.GameOptions.CurrentLetterHighlight
                 Else
-                    o = _cells(cellNo).BackColor
-
-                    If o.ToArgb = Color.White.ToArgb Then
+                    If _cells(cellNo).BackColor.ToArgb = Color.White.ToArgb Then
                         _cells(cellNo).BackColor = Common.GameOptions.CurrentWordHighlight
                     Else
                         _cells(cellNo).BackColor = Common.GameOptions.CurrentWordHighlightDark
@@ -830,7 +819,7 @@ Public MustInherit Class Puzzle
                 Me.DrawCell(cellNo Mod Me.gridW, cellNo \ Me.gridW)
 
                 cellNo = cellNo + Me.gridW
-            Loop While cellNo < _cells.Length AndAlso Me._cells(cellNo).CellType > 1
+            Loop While cellNo < _cells.Length AndAlso Me._cells(cellNo).CellType > Common.CellType.Black
         End If
     End Sub
 
@@ -1014,8 +1003,8 @@ Public MustInherit Class Puzzle
 
         press.Clicked = False
         If press.InBounds = False Then Exit Sub
-        ' Cells with CellType 1 or less are never selected.
-        If _cells(press.Index).CellType <= 1 Then Exit Sub
+        ' Black and Empty cells are never selected.
+        If _cells(press.Index).CellType <= Common.CellType.Black Then Exit Sub
 
         If press.Index = Me._selectedCell Then
             ' a single click on the current selected cell changes direction
@@ -1094,25 +1083,22 @@ Public MustInherit Class Puzzle
     ''' </summary>
     Private Function FindNumberAtAcross(ByVal index As Int32) As Int32
         Dim cellNo As Int32 = index
-        Dim number_cell As Int32
 
         ' First cell across
         While cellNo - 1 >= 0 AndAlso cellNo Mod Me.gridW <> 0
-            If _cells(cellNo - 1).CellType <= 1 Then Exit While
+            If _cells(cellNo - 1).CellType <= Common.CellType.Black Then Exit While
             cellNo = cellNo - 1
         End While
 
         ' A cell with nothing to its left forms an across word only if the next cell continues it.
         ' A single cell has no across clue.
         If cellNo = index Then
-            If cellNo + 1 >= _cells.Length OrElse (cellNo + 1) Mod Me.gridW = 0 OrElse _cells(cellNo + 1).CellType <= 1 Then
-                number_cell = -1
-                Return number_cell
+            If cellNo + 1 >= _cells.Length OrElse (cellNo + 1) Mod Me.gridW = 0 OrElse _cells(cellNo + 1).CellType <= Common.CellType.Black Then
+                Return -1
             End If
         End If
 
-        number_cell = _cells(cellNo).Number
-        Return number_cell
+        Return _cells(cellNo).Number
     End Function
 
     ''' <summary>
@@ -1120,26 +1106,22 @@ Public MustInherit Class Puzzle
     ''' </summary>
     Private Function FindNumberAtDown(ByVal index As Int32) As Int32
         Dim cellNo As Int32
-        Dim number_cell As Int32
-        Dim origIndex As Int32 = index
 
         ' First cell down
         cellNo = index
 
         While cellNo - Me.gridW >= 0
-            If _cells(cellNo - Me.gridW).CellType <= 1 Then Exit While
+            If _cells(cellNo - Me.gridW).CellType <= Common.CellType.Black Then Exit While
             cellNo = cellNo - Me.gridW
         End While
 
-        If cellNo = origIndex Then
-            If cellNo + Me.gridW >= _cells.Length OrElse _cells(cellNo + Me.gridW).CellType <= 1 Then
-                number_cell = -1
-                Return number_cell
+        If cellNo = index Then
+            If cellNo + Me.gridW >= _cells.Length OrElse _cells(cellNo + Me.gridW).CellType <= Common.CellType.Black Then
+                Return -1
             End If
         End If
 
-        number_cell = _cells(cellNo).Number
-        Return number_cell
+        Return _cells(cellNo).Number
     End Function
 
 #Region "viewing"
@@ -1345,7 +1327,7 @@ Public MustInherit Class Puzzle
                 selectedCell = selectedCell + 1
 
                 ' At the end of the word move the pointer to its first cell
-                If (selectedCell <> 0 AndAlso selectedCell Mod gridW = 0) OrElse _cells(selectedCell).CellType <= 1 Then
+                If (selectedCell <> 0 AndAlso selectedCell Mod gridW = 0) OrElse _cells(selectedCell).CellType <= Common.CellType.Black Then
                     selectedCell = DirectCast(Me._numberTable(Me.HighlightClueNo), Int32)
                 End If
 
@@ -1396,7 +1378,7 @@ Public MustInherit Class Puzzle
                 selectedCell = selectedCell + Me.gridW
 
                 ' At the end of the word move the pointer to its first cell
-                If selectedCell >= _cells.Length OrElse _cells(selectedCell).CellType <= 1 Then
+                If selectedCell >= _cells.Length OrElse _cells(selectedCell).CellType <= Common.CellType.Black Then
                     selectedCell = DirectCast(Me._numberTable(Me.HighlightClueNo), Int32)
                 End If
 
@@ -1457,7 +1439,7 @@ Public MustInherit Class Puzzle
                 cellNo = cellNo + 1
 
                 ' At the end of the word move the pointer to its first cell
-                If cellNo = _cells.Length OrElse (cellNo <> 0 AndAlso cellNo Mod gridW = 0) OrElse _cells(cellNo).CellType <= 1 Then
+                If cellNo = _cells.Length OrElse (cellNo <> 0 AndAlso cellNo Mod gridW = 0) OrElse _cells(cellNo).CellType <= Common.CellType.Black Then
                     cellNo = DirectCast(Me._numberTable(clueIndex), Int32)
                 End If
 
@@ -1492,7 +1474,7 @@ Public MustInherit Class Puzzle
                 cellNo += gridW
 
                 ' At the end of the word move the pointer to its first cell
-                If cellNo >= _cells.Length OrElse _cells(cellNo).CellType <= 1 Then
+                If cellNo >= _cells.Length OrElse _cells(cellNo).CellType <= Common.CellType.Black Then
                     cellNo = DirectCast(Me._numberTable(clueIndex), Int32)
                 End If
 
@@ -2327,7 +2309,7 @@ Public MustInherit Class Puzzle
                 End If
 
                 i = i + 1
-            Loop While i Mod Me.gridW <> 0 AndAlso _cells(i).CellType > 1
+            Loop While i Mod Me.gridW <> 0 AndAlso _cells(i).CellType > Common.CellType.Black
         Else
             Do
                 If CheckLetter(i) = False Then
@@ -2336,7 +2318,7 @@ Public MustInherit Class Puzzle
                 End If
 
                 i = i + Me.gridW
-            Loop While i < _cells.Length AndAlso _cells(i).CellType > 1
+            Loop While i < _cells.Length AndAlso _cells(i).CellType > Common.CellType.Black
         End If
 
         If foundOne = True Then
@@ -2390,7 +2372,7 @@ Public MustInherit Class Puzzle
     ''' marks the cell as revealed.</summary>
     Private Function RevealLetter(ByVal index As Int32) As Boolean
         ' An already correct letter is neither revealed nor counted.
-        If ((_cells(index).Answer = _cells(index).Letter)) Then Return False
+        If _cells(index).Answer = _cells(index).Letter Then Return False
 
         If Not Me.InsertLetter(index, _cells(index).Answer) Then Return False
 
@@ -2426,7 +2408,7 @@ Public MustInherit Class Puzzle
                 End If
 
                 i = i + 1
-            Loop While i Mod Me.gridW <> 0 AndAlso _cells(i).CellType > 1
+            Loop While i Mod Me.gridW <> 0 AndAlso _cells(i).CellType > Common.CellType.Black
 
             If _cluesAcross.GetClue(Me.HighlightClueNo).ClueState <> Common.ClueState.Completed Then
                 _cluesAcross.GetClue(Me.HighlightClueNo).ClueState = Common.ClueState.Completed
@@ -2440,7 +2422,7 @@ Public MustInherit Class Puzzle
                 End If
 
                 i = i + Me.gridW
-            Loop While i < _cells.Length AndAlso _cells(i).CellType > 1
+            Loop While i < _cells.Length AndAlso _cells(i).CellType > Common.CellType.Black
             If _cluesDown.GetClue(Me.HighlightClueNo).ClueState <> Common.ClueState.Completed Then
                 _cluesDown.GetClue(Me.HighlightClueNo).ClueState = Common.ClueState.Completed
                 RaiseEvent RefreshClueListView(False)
@@ -2587,12 +2569,12 @@ Public MustInherit Class Puzzle
             Do
                 vals.Add(num)
                 num += 1
-            Loop While num Mod Me.gridW <> 0 AndAlso _cells(num).CellType > 1
+            Loop While num Mod Me.gridW <> 0 AndAlso _cells(num).CellType > Common.CellType.Black
         Else
             Do
                 vals.Add(num)
                 num = num + Me.gridW
-            Loop While num < _cells.Length AndAlso _cells(num).CellType > 1
+            Loop While num < _cells.Length AndAlso _cells(num).CellType > Common.CellType.Black
         End If
 
         Dim selections(vals.Count - 1) As Int32

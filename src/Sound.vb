@@ -53,7 +53,7 @@ Public Structure Sound
     ''' </summary>
     Public Sub New(ByVal stream As System.IO.Stream)
         ReDim buffer(CInt(stream.Length))
-        stream.Read(buffer, 0, Fix(CInt(stream.Length)))
+        stream.Read(buffer, 0, CInt(stream.Length))
     End Sub
 
     ''' <summary>

@@ -92,7 +92,7 @@ Partial Public Class frmDownload
     Private Sub DeletePuzzleLink(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmuDelete.Click
         'delete the selected item in the listbox and the download url
         If Me.lbxPuzzleLinks.SelectedIndex = -1 Then Exit Sub
-        If MsgBox("Puzzle link will be permanently deleted. Continue?", CType(MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, MsgBoxStyle), "Mobile Crossword") = MsgBoxResult.Yes Then
+        If MsgBox("Puzzle link will be permanently deleted. Continue?", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, "Mobile Crossword") = MsgBoxResult.Yes Then
             Me.lbxPuzzleLinks.Items.RemoveAt(Me.lbxPuzzleLinks.SelectedIndex)
             isUpdatePuzzleSources = True
 
@@ -162,7 +162,6 @@ Partial Public Class frmDownload
 
             Dim line As String
             Dim fields() As String
-            Dim item As LinkItem
             For Each line In lines
                 fields = line.Split(Chr(10))
                 ' Records without exactly one LF are skipped, so an empty or damaged file gives an
@@ -190,7 +189,7 @@ Partial Public Class frmDownload
 
         Cursor.Current = Cursors.WaitCursor
 
-        Dim result As IAsyncResult = webRequest.BeginGetResponse(AddressOf HandleResponse, webRequest)
+        webRequest.BeginGetResponse(AddressOf HandleResponse, webRequest)
 
         Return False
 
@@ -227,7 +226,7 @@ Partial Public Class frmDownload
         If contentDisp IsNot Nothing Then
             ' For "attachment; filename=us2126a-2005.puz" the second part matches and the name is
             ' "us2126a-2005.puz". Without a usable name the file is saved as "file.bin".
-            For Each disp As String In contentDisp.Split(CType(";", Char))
+            For Each disp As String In contentDisp.Split(";"c)
                 match = Regex.Match(disp, "filename=(.+)")
                 If match.Success Then
                     'keep only the file name part, without any folder
@@ -290,7 +289,7 @@ Partial Public Class frmDownload
         Me.inpMain.Enabled = False 'removes keyboard
 
         If Me.btnDownload.Enabled = False AndAlso Me.lbxPuzzleLinks.SelectedIndex <> -1 Then
-            If MsgBox("File downloading in progress", CType(MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, MsgBoxStyle), [Const].APP_NAME) = MsgBoxResult.No Then
+            If MsgBox("File downloading in progress", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, [Const].APP_NAME) = MsgBoxResult.No Then
                 ' Cancelling skips SavePuzzleLinks; the links are saved on a later close.
                 e.Cancel = True 'stop the shutdown
                 Exit Sub

@@ -87,7 +87,7 @@ Public Class frmNotepad
         ' Must be recorded before the keyboard is enabled below, because that fires
         ' EnabledChanged, which measures against this height.
         notepadHeight = tbxNotepad.Height
-        tbxNotepad.MaxLength = 1024
+        tbxNotepad.MaxLength = Puzzle.NOTEPAD_MAX_LENGTH
         tbxNotepad.Focus()
         If inpMain.Enabled = False Then inpMain.Enabled = True
     End Sub

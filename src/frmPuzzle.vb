@@ -565,16 +565,11 @@ Public Class frmPuzzle
             Dim internalFont As New Drawing.Font("Tahoma", 8, Drawing.FontStyle.Regular)
             Dim clueBoxHeight As Integer
 
-            Dim locSize As SizeF
-            Dim textSize As Size
-
             ' The box height is three lines of Tahoma 8 text plus 2 pixels. If "M" measures 13
             ' pixels high, the clue box is 13 * 3 + 2 = 41.
             Dim g As Graphics = Me.CreateGraphics
-            locSize = g.MeasureString("M", internalFont)
+            clueBoxHeight = (g.MeasureString("M", internalFont).ToSize.Height * 3) + 2
             g.Dispose()
-            textSize = locSize.ToSize
-            clueBoxHeight = (textSize.Height * 3) + 2
 
             ' Set client bounds
             If _mcInstance.GameOptions.ClueboxAlignTop Then
