@@ -319,8 +319,8 @@ Public MustInherit Class Puzzle
             gridPixelH = Me.Height
         End If
 
-        Dim hsb2 As Boolean = False
-        Dim vsb2 As Boolean = False
+        Dim showHsb As Boolean = False
+        Dim showVsb As Boolean = False
 
         offsetPixelX = 0
         offsetPixelY = 0
@@ -329,27 +329,27 @@ Public MustInherit Class Puzzle
 
         ' Convert.ToInt16 turns True into 1 (CInt would give -1). Each "size *
         ' Convert.ToInt16(flag)" term therefore subtracts a scroll bar only when that bar will be
-        ' shown. vsb2 is still False here, so the first width test ignores the vertical bar.
-        If GridWidth * _cellSize > Me.Width - vsb.Width * Convert.ToInt16(vsb2) Then
-            If horizSb = True Then hsb2 = True
+        ' shown. showVsb is still False here, so the first width test ignores the vertical bar.
+        If GridWidth * _cellSize > Me.Width - vsb.Width * Convert.ToInt16(showVsb) Then
+            If horizSb = True Then showHsb = True
 
             ' Only reached when a horizontal bar is needed, so its height is taken off before
             ' deciding on a vertical bar. Otherwise the grid is centred vertically, e.g. Height
             ' 268, gridH 10, cell 24, bar 13 → (268 - 240 - 13) \ 2 = 7.
-            If GridHeight * _cellSize > Me.Height - hsb.Height * Convert.ToInt16(hsb2) Then
-                If vertiSb = True Then vsb2 = True
+            If GridHeight * _cellSize > Me.Height - hsb.Height * Convert.ToInt16(showHsb) Then
+                If vertiSb = True Then showVsb = True
             Else
-                offsetPixelY = (Me.Height - (gridH * _cellSize) - (hsb.Height) * (Convert.ToInt16(hsb2))) \ 2
+                offsetPixelY = (Me.Height - (gridH * _cellSize) - (hsb.Height) * (Convert.ToInt16(showHsb))) \ 2
             End If
-        ElseIf GridHeight * _cellSize > Me.Height - vsb.Height * Convert.ToInt16(vsb2) Then
-            If vertiSb = True Then vsb2 = True
+        ElseIf GridHeight * _cellSize > Me.Height - vsb.Height * Convert.ToInt16(showVsb) Then
+            If vertiSb = True Then showVsb = True
 
             ' The vertical bar narrows the view, so the width is tested again with that bar
             ' included. A grid that fits only without the bar still gets a horizontal bar.
-            If GridWidth * _cellSize > Me.Width - vsb.Width * Convert.ToInt16(vsb2) Then
-                If horizSb = True Then hsb2 = True
+            If GridWidth * _cellSize > Me.Width - vsb.Width * Convert.ToInt16(showVsb) Then
+                If horizSb = True Then showHsb = True
             Else
-                offsetPixelX = (Me.Width - (gridW * _cellSize) - (vsb.Width * Convert.ToInt16(vsb2))) \ 2
+                offsetPixelX = (Me.Width - (gridW * _cellSize) - (vsb.Width * Convert.ToInt16(showVsb))) \ 2
             End If
         Else
             ' Grid fits both ways and is centred, e.g. Width 240, gridW 15, cell 15 → offsetPixelX
@@ -359,20 +359,20 @@ Public MustInherit Class Puzzle
         End If
 
         ' Resize
-        If vsb2 = True Then
-            vsb.Bounds = New Rectangle(Me.Width - vsb.Width, 0, vsb.Width, Me.Height - hsb.Height * Convert.ToInt16(hsb2))
+        If showVsb = True Then
+            vsb.Bounds = New Rectangle(Me.Width - vsb.Width, 0, vsb.Width, Me.Height - hsb.Height * Convert.ToInt16(showHsb))
             ' LargeChange is the number of whole cells along the bar, e.g. 268 \ 24 = 11.
             vsb.LargeChange = vsb.Height \ _cellSize
         End If
 
-        If hsb2 = True Then
-            hsb.Bounds = New Rectangle(0, Me.Height - hsb.Height, Me.Width - vsb.Width * Convert.ToInt16(vsb2), hsb.Height)
+        If showHsb = True Then
+            hsb.Bounds = New Rectangle(0, Me.Height - hsb.Height, Me.Width - vsb.Width * Convert.ToInt16(showVsb), hsb.Height)
             hsb.LargeChange = hsb.Width \ _cellSize
         End If
 
         ' Reposition grid relative to windows size
-        vertical_cells_displayed = CType(Math.Ceiling((Me.Height - hsb.Height * Convert.ToInt16(hsb2)) / _cellSize), Int32)
-        horizontal_cells_displayed = CType(Math.Ceiling((Me.Width - vsb.Width * Convert.ToInt16(vsb2)) / _cellSize), Int32)
+        vertical_cells_displayed = CType(Math.Ceiling((Me.Height - hsb.Height * Convert.ToInt16(showHsb)) / _cellSize), Int32)
+        horizontal_cells_displayed = CType(Math.Ceiling((Me.Width - vsb.Width * Convert.ToInt16(showVsb)) / _cellSize), Int32)
 
         If vertical_cells_displayed > gridH Then
             offsetCellY = 0
@@ -391,7 +391,7 @@ Public MustInherit Class Puzzle
         End If
 
         ' The panel fills the corner square left between the two bars when both are shown.
-        If vsb2 = True AndAlso hsb2 <> False Then
+        If showVsb = True AndAlso showHsb <> False Then
             panelControl.Location = New Point(Me.Width - panelControl.Width, Me.Height - panelControl.Height)
             panelControl.Visible = True
         ElseIf panelControl.Visible = True Then
@@ -399,8 +399,8 @@ Public MustInherit Class Puzzle
         End If
 
         ' Show or hide scroll bars
-        vsb.Visible = vsb2
-        hsb.Visible = hsb2
+        vsb.Visible = showVsb
+        hsb.Visible = showHsb
 
         ' MemoryBitmap that holds the image
         If Me.MemoryBitmap Is Nothing Then

@@ -354,7 +354,7 @@ Public Class frmPuzzle
         If Me.m_mnuToolsRegister Is Nothing Then
             Me.m_puzzle.Save()
         End If
-        Me.downloadHandler.SendEmail(Me.m_puzzle.Filename)
+        Me.mainForm.SendEmail(Me.m_puzzle.Filename)
     End Sub
 
     Private Sub mnuToolsBeamCrossword_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuToolsBeamCrossword.Click
@@ -362,7 +362,7 @@ Public Class frmPuzzle
         If Me.m_mnuToolsRegister Is Nothing Then
             Me.m_puzzle.Save()
         End If
-        Me.downloadHandler.Beam(Me.m_puzzle.Filename, Me)
+        Me.mainForm.Beam(Me.m_puzzle.Filename, Me)
     End Sub
 
     Private Sub mnuToolsSavePuzzleAs_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuToolsSavePuzzleAs.Click
@@ -447,7 +447,7 @@ Public Class frmPuzzle
     Private saveDialog As SaveFileDialog
     Private clueBox As ClueBox
     Private positionLabel As System.Windows.Forms.TextBox
-    Private downloadHandler As frmMain
+    Private mainForm As frmMain
     Private notepadForm As frmNotepad
     Private puzzleHeight As Integer
     Private imgList As ImageList
@@ -468,7 +468,7 @@ Public Class frmPuzzle
     ''' </summary>
     Public Sub New(ByVal parent As frmMain)
         Me.New()
-        Me.downloadHandler = parent
+        Me.mainForm = parent
         _mcInstance.GameOptions.LastPuzzle = ""
     End Sub
 
