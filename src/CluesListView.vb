@@ -22,9 +22,9 @@ Public NotInheritable Class CluesListView
     End Structure
 
     ''' <summary>
-    ''' TextTopPady is also the x position of the clue number.
+    ''' The clue number is drawn at NumberLeftPosition and its text at TextLeftPosition.
     ''' </summary>
-    Private TextLeftPosition As Integer = 30, TextTopPady As Integer = 2
+    Private TextLeftPosition As Integer = 30, NumberLeftPosition As Integer = 2
     Private Const textBottomPady As Integer = 2
 
     Private itemArray As New System.Collections.ArrayList()
@@ -153,7 +153,7 @@ Public NotInheritable Class CluesListView
 
             ' The number is drawn only on a clue's first line.
             If clueItem.ClueNo > 0 Then
-                Me.screenBufferGraphics.DrawString(clueItem.ClueNo.ToString() & ".", Me.Font, textBrush, Me.TextTopPady, nRow)
+                Me.screenBufferGraphics.DrawString(clueItem.ClueNo.ToString() & ".", Me.Font, textBrush, Me.NumberLeftPosition, nRow)
             End If
 
             ' State is read from m_Clues on every draw, so strike-through follows solving without
@@ -295,14 +295,14 @@ Public NotInheritable Class CluesListView
                 End Select
                 ' -1 leaves the selection and the view unchanged.
                 If tmp_itemNo > -1 Then
-                    Dim x As Integer = Me.itemSelectedIndex
+                    Dim oldIndex As Integer = Me.itemSelectedIndex
                     Me.itemSelectedIndex = tmp_itemNo
 
                     ' must calculate the length of the just deselected clue
-                    Dim clueItem As ItemClues = CType(Me.itemArray(x), ItemClues)
+                    Dim clueItem As ItemClues = CType(Me.itemArray(oldIndex), ItemClues)
                     Dim oldClueNo As Integer = Math.Abs(clueItem.ClueNo)
-                    Dim len As Integer = GetNumberOfLines(x, oldClueNo)
-                    ReDrawLines(x - Me.itemTopIndex, len, False)
+                    Dim len As Integer = GetNumberOfLines(oldIndex, oldClueNo)
+                    ReDrawLines(oldIndex - Me.itemTopIndex, len, False)
 
 
                     ' whether the just selected clue is off-screen or on-screen , we need to make the new clue visible on the screen
@@ -500,7 +500,7 @@ Public NotInheritable Class CluesListView
             Me.screenBufferGraphics = Graphics.FromImage(Me.screenBufferImage)
 
             ' measure number of line which the control has
-            Dim splitLine As New SplitLines(screenBufferGraphics, (Bounds.Width - Me.TextLeftPosition - Me.vsb.Width) - Me.TextTopPady * 2)
+            Dim splitLine As New SplitLines(screenBufferGraphics, (Bounds.Width - Me.TextLeftPosition - Me.vsb.Width) - Me.NumberLeftPosition * 2)
             splitLine.Font = New Font(Me.Font.Name, Me.Font.Size, Me.Font.Style)
 
             Dim selectedClueNo As Integer = Me.ClueNo
