@@ -942,7 +942,7 @@ Public Class frmPuzzle
 
     Public Event ShortCutClose()
 
-    Private Sub m_puzzle_RefreshCLueListView(ByVal _Across As Boolean) Handles m_puzzle.RefreshClueListView
+    Private Sub m_puzzle_RefreshClueListView(ByVal _Across As Boolean) Handles m_puzzle.RefreshClueListView
         If _Across Then
             If Not Me.m_across Is Nothing Then
                 Me.m_across.RefreshLines()
